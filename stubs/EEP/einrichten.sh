@@ -18,7 +18,7 @@ mkdir -p "$key"
 cat > "$key/values.xml" <<XML
 <values>
 <value name="ResBase" type="string">$dir/Resourcen</value>
-<value name="VERSION" type="string">10.0</value>
+<value name="VERSION" type="int">100</value>
 <value name="LastAnl" type="string">$dir/Resourcen/Anlagen/Beispiel.anl3</value>
 </values>
 XML

@@ -1,5 +1,9 @@
 Partial Public Class C1
 
+    Public Shared Sub P11_PlanExAnlageLaden()
+
+    End Sub
+
     ''' <summary>
     ''' Writes the open layout to Anlagen_ZALLAVIA\&lt;TELLAVEL_Anlage&gt;.tellavel and .prx below Pfad_PlanEx,
     ''' replacing both files. The .tellavel holds the header, one TELLAVELSymbol line per used grid cell, then

@@ -9,6 +9,7 @@ Partial Public Class C1
     ''' must reset anything the first one set.
     ''' </summary>
     Public Shared EEPAnl_PfadUndName As String  'EEP-Anlage incl. Pfad
+    Public Shared EEPSignale_VkOrt As String
     ''' <summary>
     ''' Short arithmetic in VB stays Short and is overflow-checked by default. A product of these
     ''' two sizes, such as 200 * 200 = 40000, therefore throws OverflowException unless it is

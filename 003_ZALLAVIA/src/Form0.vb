@@ -206,6 +206,13 @@ Public Class Form0
         Me.Refresh()
     End Sub
 
+    Private Sub Manifest()
+        'Dezimaltrenner der aktuellen Kultur feststellen: eine Zahl mit Nachkommastelle formatieren
+        nDezTest = 1.5
+        sDezTest = CStr(nDezTest)
+        DezTrenn = Mid(sDezTest, 2, 1)
+    End Sub
+
     Private Sub P01_Einrichtung()
         'Liest die Weichendefinitionen aus der WeichenDef.txt in die WeichenTab ein
         Dim Datei As IO.StreamReader

@@ -25,25 +25,25 @@ Partial Public Class Form7
         fehlerLokal = False
 
         'gleisweg-startposition festlegen
-        Form5.TELLAVEL_WeiStra_Start(Form5.TELLAVEL_WeiStra_Ind) = vs
-        Form5.TELLAVEL_WeiStra_Ziel(Form5.TELLAVEL_WeiStra_Ind) = vz
-        Form5.TELLAVEL_WeiStra_Richt(Form5.TELLAVEL_WeiStra_Ind) = rs
-        Form5.TELLAVEL_WeiStra_ErstStep(Form5.TELLAVEL_WeiStra_Ind) = 0
-        Form5.TELLAVEL_WeiStra_AnmWeich_X(Form5.TELLAVEL_WeiStra_Ind) = 0
-        Form5.TELLAVEL_WeiStra_AnmWeich_Y(Form5.TELLAVEL_WeiStra_Ind) = 0
-        Form5.GlAnl_Ziel(Form5.StaZi_Gleis_X(vz), Form5.StaZi_Gleis_Y(vz)) = True
+        C1.TELLAVEL_WeiStra_Start(C1.TELLAVEL_WeiStra_Ind) = vs
+        C1.TELLAVEL_WeiStra_Ziel(C1.TELLAVEL_WeiStra_Ind) = vz
+        C1.TELLAVEL_WeiStra_Richt(C1.TELLAVEL_WeiStra_Ind) = rs
+        C1.TELLAVEL_WeiStra_ErstStep(C1.TELLAVEL_WeiStra_Ind) = 0
+        C1.TELLAVEL_WeiStra_AnmWeich_X(C1.TELLAVEL_WeiStra_Ind) = 0
+        C1.TELLAVEL_WeiStra_AnmWeich_Y(C1.TELLAVEL_WeiStra_Ind) = 0
+        C1.GlAnl_Ziel(C1.StaZi_Gleis_X(vz), C1.StaZi_Gleis_Y(vz)) = True
         ' The target track cell is marked before the index moves on, so it stays marked even when
         ' the overflow error follows.
-        Form5.TELLAVEL_WeiStra_Ind = Form5.TELLAVEL_WeiStra_Ind + 1 'Gleisweg-Suchergebnisindex
+        C1.TELLAVEL_WeiStra_Ind = C1.TELLAVEL_WeiStra_Ind + 1 'Gleisweg-Suchergebnisindex
 
         ' The entry is written before this check, so indexes 0 to 50 pass and writing index 51
         ' raises E-G07-P68A1; the arrays must reach index 51.
-        If Form5.TELLAVEL_WeiStra_Ind > 51 Then
-            Form5.P98_FehlerBehandlungGrundstellen()
-            Form5.Fehl_Art = "E"
-            Form5.Fehl_Code = "E-G07-P68A1"
-            Form5.P99_FehlerBehandlung()
-            Form5.KzFehler = True
+        If C1.TELLAVEL_WeiStra_Ind > 51 Then
+            C1.P98_FehlerBehandlungGrundstellen()
+            C1.Fehl_Art = "E"
+            C1.Fehl_Code = "E-G07-P68A1"
+            C1.P99_FehlerBehandlung()
+            C1.KzFehler = True
         End If
 
 
@@ -55,21 +55,21 @@ Partial Public Class Form7
     ''' </summary>
     Private Sub P68B_TELLAVEL_WeiStep_IndErhoehen()
 
-        Form5.TELLAVEL_WeiStep_Ind = Form5.TELLAVEL_WeiStep_Ind + 1
+        C1.TELLAVEL_WeiStep_Ind = C1.TELLAVEL_WeiStep_Ind + 1
 
-        If Form5.TELLAVEL_WeiStep_Ind > Form5.TELLAVEL_WeiStep_Dim Then
+        If C1.TELLAVEL_WeiStep_Ind > C1.TELLAVEL_WeiStep_Dim Then
 
             ' Example: with Dim 10, Ind reaching 11 raises Dim to 15, giving room up to Ind 15.
-            Form5.TELLAVEL_WeiStep_Dim = Form5.TELLAVEL_WeiStep_Dim + 5
+            C1.TELLAVEL_WeiStep_Dim = C1.TELLAVEL_WeiStep_Dim + 5
 
-            ReDim Preserve Form5.TELLAVEL_WeiStep_X(Form5.TELLAVEL_WeiStep_Dim)
-            ReDim Preserve Form5.TELLAVEL_WeiStep_Y(Form5.TELLAVEL_WeiStep_Dim)
-            ReDim Preserve Form5.TELLAVEL_WeiStep_N(Form5.TELLAVEL_WeiStep_Dim)
-            ReDim Preserve Form5.TELLAVEL_WeiStep_M(Form5.TELLAVEL_WeiStep_Dim)
-            ReDim Preserve Form5.TELLAVEL_WeiStep_S(Form5.TELLAVEL_WeiStep_Dim)
-            ReDim Preserve Form5.TELLAVEL_WeiStep_V(Form5.TELLAVEL_WeiStep_Dim)
-            ReDim Preserve Form5.TELLAVEL_WeiStep_W(Form5.TELLAVEL_WeiStep_Dim)
-            ReDim Preserve Form5.TELLAVEL_WeiStep_R(Form5.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_X(C1.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_Y(C1.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_N(C1.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_M(C1.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_S(C1.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_V(C1.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_W(C1.TELLAVEL_WeiStep_Dim)
+            ReDim Preserve C1.TELLAVEL_WeiStep_R(C1.TELLAVEL_WeiStep_Dim)
 
         End If
 
@@ -85,40 +85,40 @@ Partial Public Class Form7
         Dim o As Short
 
         ' Dimensionierung Grundstellung Weichen Hilfsvariable 
-        For o = 0 To Form5.WeiGleisNrDim
+        For o = 0 To C1.WeiGleisNrDim
 
             ' Zero means no track and is skipped; the largest track number sets the bound, because
             ' the array is indexed directly by track number.
-            If Form5.WeiGleisNr(o) <> 0 Then
-                If Form5.WeiGleisNr(o) > Form5.WeiGruSt_SKM_Dim Then
-                    Form5.WeiGruSt_SKM_Dim = Form5.WeiGleisNr(o)
+            If C1.WeiGleisNr(o) <> 0 Then
+                If C1.WeiGleisNr(o) > C1.WeiGruSt_SKM_Dim Then
+                    C1.WeiGruSt_SKM_Dim = C1.WeiGleisNr(o)
                 End If
             End If
 
         Next o
 
         ' ReDim without Preserve clears every base position before the loop below fills it.
-        ReDim Form5.WeichenGrundSt_SKM(Form5.WeiGruSt_SKM_Dim)
+        ReDim C1.WeichenGrundSt_SKM(C1.WeiGruSt_SKM_Dim)
 
 
         ' Grundstellung Weichen bestimmen (Hilfsvariable)
-        For o = 0 To Form5.WeiGleisNrDim
+        For o = 0 To C1.WeiGleisNrDim
 
-            If Form5.WeiGleisNr(o) <> 0 Then
+            If C1.WeiGleisNr(o) <> 0 Then
                 ' An entry already marked "F" keeps its mark; otherwise a later entry with the
                 ' same track number overwrites an earlier one.
-                If Form5.WeichenGrundSt_SKM(Form5.WeiGleisNr(o)) <> "F" Then
-                    Form5.WeichenGrundSt_SKM(Form5.WeiGleisNr(o)) = Form5.WeiGleisGrust(o)
+                If C1.WeichenGrundSt_SKM(C1.WeiGleisNr(o)) <> "F" Then
+                    C1.WeichenGrundSt_SKM(C1.WeiGleisNr(o)) = C1.WeiGleisGrust(o)
                 End If
             End If
 
         Next o
 
         'Fahrstrassenschreibschutz zum Erstellen der restlichen
-        Form5.WeichenGrundSt_SKM(SteuStreck_WSGleisNr(1, 2)) = "X"
+        C1.WeichenGrundSt_SKM(SteuStreck_WSGleisNr(1, 2)) = "X"
 
         'Kontakt-Arbeitsindex
-        Form5.Tak_Index = 0
+        C1.Tak_Index = 0
 
         ' The shared StX and StY are the loop counters; they stay at their last values after the
         ' loops end.
@@ -162,7 +162,7 @@ Partial Public Class Form7
     Private Sub P7010_AllgemeineSteuerstrecken(ByVal x As Byte, ByVal y As Byte)
 
         'Steuerdatei nur verarbeiten, wenn gültiges Diagramm
-        If Form5.DiPla_StartGleis(DA) <> 255 Then
+        If C1.DiPla_StartGleis(DA) <> 255 Then
             'Beschaltungsart
             BedArt = SteuStreck_BedArt(x, y)
             BedValue1 = SteuStreck_BedValue1(x, y)
@@ -211,15 +211,15 @@ Partial Public Class Form7
         AnmeldWeicheNr = WSWeicheNr
 
         'Zielgleis aus dem Diagramm bestimmen (dort ist immer das Start- und Zielgleis vorhanden)
-        StartZielGleis = Form5.DiPla_StartGleis(DA)
+        StartZielGleis = C1.DiPla_StartGleis(DA)
 
         Dim sgx As Byte
         Dim sgy As Byte
-        sgx = Form5.StaZi_Gleis_X(StartZielGleis)
-        sgy = Form5.StaZi_Gleis_Y(StartZielGleis)
-        GleisSymbol = Form5.GlAnl_GleisSymbol(sgx, sgy)
-        GleisAusr = Form5.GlAnl_Ausrichtung(sgx, sgy)
-        StartGleisNr = Form5.EEP_GleisId(Form5.GlAnl_GleisNummerInd(sgx, sgy))
+        sgx = C1.StaZi_Gleis_X(StartZielGleis)
+        sgy = C1.StaZi_Gleis_Y(StartZielGleis)
+        GleisSymbol = C1.GlAnl_GleisSymbol(sgx, sgy)
+        GleisAusr = C1.GlAnl_Ausrichtung(sgx, sgy)
+        StartGleisNr = C1.EEP_GleisId(C1.GlAnl_GleisNummerInd(sgx, sgy))
 
         Dim IX As Byte
         Dim IY As Byte
@@ -228,8 +228,8 @@ Partial Public Class Form7
         Dim iz3 As Byte
         Dim RiStart As Byte
         Dim RiEnde As Byte
-        IX = Form5.EEP_Plx_Symbol(Form5.StaZi_GleisIndex(StartZielGleis))
-        IY = Form5.EEP_Plx_Ausrichtung(Form5.StaZi_GleisIndex(StartZielGleis))
+        IX = C1.EEP_Plx_Symbol(C1.StaZi_GleisIndex(StartZielGleis))
+        IY = C1.EEP_Plx_Ausrichtung(C1.StaZi_GleisIndex(StartZielGleis))
         ix3 = 0
         iy3 = 0
 
@@ -248,7 +248,7 @@ Partial Public Class Form7
         ' Richtung is kept before the error check because the next P74 call reuses the same
         ' variable.
         RiStart = Richtung 'Fallunterscheidung im Zielgleis
-        If Form5.KzFehler Then Exit Sub 'jetzt erst prüfen
+        If C1.KzFehler Then Exit Sub 'jetzt erst prüfen
 
         'Anschaltkontakt für das Startgleis
         Kon_KontaktAdresseTyp = "G"
@@ -257,23 +257,23 @@ Partial Public Class Form7
         Kon_Richtung = Richtung
         Kon_Funktion = "A"
         Kon_AnfangOderEnde = "A"
-        Kon_Verzoegerung = Form5.DiPla_Verzoegerung(DA)
-        Kon_Umkehr = Form5.DiPla_RichtUmkehr(DA)
+        Kon_Verzoegerung = C1.DiPla_Verzoegerung(DA)
+        Kon_Umkehr = C1.DiPla_RichtUmkehr(DA)
         Kon_Route = ""
         Kon_Filter = ""
         P71_KontaktEinfuegen()
 
         'Zielweiche bei der Anmeldung freischalten (noch nicht anschalten)
-        Form5.WeichenGrundSt_SKM(Kon_ZielAdresse) = "F"
+        C1.WeichenGrundSt_SKM(Kon_ZielAdresse) = "F"
 
         'Signal am Start anschalten
-        SigLfdNr = Form5.TELLAVEL_SigNr(Form5.GlAnl_TELLAVEL_Symbol(Form5.StaZi_Gleis_X(StartZielGleis), Form5.StaZi_Gleis_Y(StartZielGleis)))
+        SigLfdNr = C1.TELLAVEL_SigNr(C1.GlAnl_TELLAVEL_Symbol(C1.StaZi_Gleis_X(StartZielGleis), C1.StaZi_Gleis_Y(StartZielGleis)))
         ' Kon_AdrInGleis and Kon_Richtung are not reset here, so the signal contact uses the
         ' position and direction of the switch-on contact above.
         Kon_ZielTyp = "M"
         Kon_Typ = "B"
         Kon_ZielNr = SigLfdNr
-        Kon_ZielAdresse = Form5.TELLAVEL_GleisNr(Form5.StaZi_TELLAVEL_Start(StartZielGleis))
+        Kon_ZielAdresse = C1.TELLAVEL_GleisNr(C1.StaZi_TELLAVEL_Start(StartZielGleis))
 
         Kon_KontaktAdresseTyp = "G"
         Kon_KontaktAdresse = StartGleisNr
@@ -284,7 +284,7 @@ Partial Public Class Form7
         Kon_Filter = ""
         Kon_Route = ""
         ' The signal contact only acts while signal TELLAVEL_SigNr(1) has value 3.
-        Kon_BedSchaltNr = Form5.TELLAVEL_SigNr(1)
+        Kon_BedSchaltNr = C1.TELLAVEL_SigNr(1)
         Kon_BedValue = 3
         P71_KontaktEinfuegen()
 
@@ -308,7 +308,7 @@ Partial Public Class Form7
             P74_KontaktAdrStartGleis("B", "E", DA, sgx, sgy, GleisSymbol, GleisAusr, StartGleisNr, AdrInGleis, Richtung)
         End If
         RiEnde = Richtung 'Fallunterscheidung im Zielgleis
-        If Form5.KzFehler Then Exit Sub 'jetzt erst prüfen
+        If C1.KzFehler Then Exit Sub 'jetzt erst prüfen
 
         'Aderesse des Kontaktes muss bei Weichen nicht als Ende (E) verändert werden
         Select Case GleisSymbol

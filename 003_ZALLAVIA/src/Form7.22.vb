@@ -7,11 +7,6 @@ Partial Public Class Form7
 
 #Region " Deklarationen "
 
-    ''' <summary>
-    ''' These are parallel tables; P83 grows both together.
-    ''' </summary>
-    Private jTab2() As String
-
 #End Region
 
 #Region " Funktionen/Prozeduren  "

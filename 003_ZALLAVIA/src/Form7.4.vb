@@ -1,13 +1,6 @@
 Partial Public Class Form7
     Inherits Form
 
-#Region "Declarations"
-
-    Dim KzFahrStr_M As Boolean
-    Dim KzFahrStr_R As Boolean
-
-#End Region
-
     ''' <summary>
     ''' Tries every ordered pair of different signals and keeps a plan row only when the route
     ''' search succeeds.

@@ -4,6 +4,9 @@ Option Explicit On
 Partial Public Class Form7
     Inherits System.Windows.Forms.Form
 
+    Private Sub P21_KnotenImGleisfeldFeststellen()
+
+    End Sub
 
     '*********************************************************************
     '** Zuordnung von Gleissymbolen zu berechneten Wegen                **

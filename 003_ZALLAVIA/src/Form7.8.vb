@@ -3,8 +3,6 @@ Imports System.Drawing.Drawing2D     'fürs Zeichnen des Gleisplanes bzw. der -s
 Partial Public Class Form7
     Inherits Form
 
-    Private PrioWeicheDim As Byte
-
     Private Sub P26_GemeinsameZielKonflikteFeststellen(ByRef d As Byte)            'Ziel
         '   Allg. - Om  ueberpruefen, ob sich Ziele in ihren Konflikten gegenseitig  ueberschneiden
         '   Aufruf aus P2_ZielauswahlAusEnde

@@ -1,10 +1,6 @@
 Partial Public Class Form8
     Inherits System.Windows.Forms.Form
 
-    Dim EEP_GleisId As String
-    Dim EEP_KeyId As String
-    Dim EEP_Stil As String
-    Dim EEP_KontaktZiel As String
     Dim EEP_AdrSchAuto As String
 
     Dim Plx_GleisNr As Short

@@ -1,0 +1,4 @@
+Partial Public Class Form13
+    Inherits System.Windows.Forms.Form
+
+End Class

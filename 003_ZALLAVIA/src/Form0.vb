@@ -306,6 +306,7 @@ Public Class Form0
             Me.Visible = False
             FormSchritt2.ShowDialog()
             If RC <> 0 Then
+                Me.Visible = True
                 Exit Sub
             End If
             P11_TELLAVELPlanTabelleGrundstellen()
@@ -322,8 +323,8 @@ Public Class Form0
                         Call P13_TELLAVELPlanTabelleSpeichern("O")
                         FormSchritt3.ShowDialog()
                         If RC <> 0 Or KzFehler Then 'Programm beenden
-                            Exit Sub
                         Else
+                            Call P13_TELLAVELPlanTabelleSpeichern("O")
                             Call FormSchritt4.ShowDialog()
                             If KzAbbruch Or KzFehler Or RC = 9 Then  ' Programm beenden
                             Else
@@ -333,7 +334,7 @@ Public Class Form0
                     End If
                 End If
             End If
-            ' Reached only when neither step 2 nor step 3 returned early.
+            ' Reached unless step 2 returned early.
             Me.Visible = True
             Me.Refresh()
         End If

@@ -40,17 +40,17 @@ Partial Public Class C1
 
         'Einlesen des Bildes für einen kleinen Block
 
-        TELLAVEL_Grund(0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm12_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Grund(0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm12_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
         ' Index matches ZoomStufe: 0 to 3 stand for the 12, 17, 35 and 51 pixel sizes.
-        TELLAVEL_Grund(1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm17_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
-        TELLAVEL_Grund(2) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm35_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
-        TELLAVEL_Grund(3) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm51_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Grund(1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm17_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Grund(2) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm35_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Grund(3) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm51_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
 
         ' Same zoom-level index as TELLAVEL_Grund, filled from the SymBlock files.
-        TELLAVEL_Block(0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock12_Grund.bmp") 'TELLAVEL-Block, ohne Tempofeld
-        TELLAVEL_Block(1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock17_Grund.bmp") 'TELLAVEL-Block, ohne Tempofeld
-        TELLAVEL_Block(2) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock35_Grund.bmp") 'TELLAVEL-Block, ohne Tempofeld
-        TELLAVEL_Block(3) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymBlock51_Grund.bmp") 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Block(0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymBlock12_Grund.bmp")) 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Block(1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymBlock17_Grund.bmp")) 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Block(2) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymBlock35_Grund.bmp")) 'TELLAVEL-Block, ohne Tempofeld
+        TELLAVEL_Block(3) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymBlock51_Grund.bmp")) 'TELLAVEL-Block, ohne Tempofeld
 
 
         ' Do ... Loop Until runs the body before testing. The bounds therefore give 16 tiles (0 to
@@ -63,10 +63,10 @@ Partial Public Class C1
                 ' Each cell gets its own Image from a separate file read, not a shared reference,
                 ' because the tile loops below draw into these images. With one shared object,
                 ' every cell would show whichever tile was drawn into it last.
-                TELLAVEL_Bild(0, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm12_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
-                TELLAVEL_Bild(1, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm17_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
-                TELLAVEL_Bild(2, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm35_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
-                TELLAVEL_Bild(3, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm51_Grund.png") 'TELLAVEL-Block, ohne Tempofeld
+                TELLAVEL_Bild(0, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm12_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
+                TELLAVEL_Bild(1, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm17_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
+                TELLAVEL_Bild(2, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm35_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
+                TELLAVEL_Bild(3, h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm51_Grund.png")) 'TELLAVEL-Block, ohne Tempofeld
                 h06_Memo = h06_Memo + 1
             Loop Until h06_Memo > 4 '"4"=> Die Backgrounds sind vorhanden.
 
@@ -81,7 +81,7 @@ Partial Public Class C1
             Do
                 ' Again one separate Image per cell, because the loop below draws a different tile
                 ' into every cell.
-                GlSym_Steu(h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp") 'Bild-Background hier kopieren
+                GlSym_Steu(h05_Memo, h06_Memo) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymNorm35_Grund.bmp")) 'Bild-Background hier kopieren
                 h06_Memo = h06_Memo + 1
 
             Loop Until h06_Memo > 1 '"1"=> Die Symbole existieren nur für ein und für zwei Felder.
@@ -96,7 +96,7 @@ Partial Public Class C1
 
         'Bitmap vom TELLAVEL-Stellpult hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SteuStreck20.bmp"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SteuStreck20.bmp")), System.Drawing.Bitmap) 'Zum hinkopieren
 
 
         ' The nesting order is the reverse of the fill loop above, but it covers the same 13 x 2
@@ -137,7 +137,7 @@ Partial Public Class C1
 
         ' Each strip replaces the previous one in h02_Memo. Only the most recently loaded strip is
         ' the source for the loop that follows.
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm12.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm12.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -161,7 +161,7 @@ Partial Public Class C1
 
         'Jetzt Mark hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELMark12.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELMark12.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -181,7 +181,7 @@ Partial Public Class C1
 
         'Jetzt Block hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELBlock12.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELBlock12.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -199,7 +199,7 @@ Partial Public Class C1
 
         'Jetzt Fehl hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELFehl12.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELFehl12.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -218,7 +218,7 @@ Partial Public Class C1
 
         'Jetzt Refe hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELRefe12.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELRefe12.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -244,7 +244,7 @@ Partial Public Class C1
 
         ' Same pattern as zoom 0, with 17-pixel tiles. Tile 15 starts at x = 255, so the strip
         ' needs at least 272 pixels.
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm17.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm17.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -262,7 +262,7 @@ Partial Public Class C1
 
         'Jetzt Mark hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELMark17.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELMark17.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -280,7 +280,7 @@ Partial Public Class C1
 
         'Jetzt Block hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELBlock17.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELBlock17.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -298,7 +298,7 @@ Partial Public Class C1
 
         'Jetzt Fehl hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELFehl17.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELFehl17.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -317,7 +317,7 @@ Partial Public Class C1
 
         'Jetzt Refe hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELRefe17.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELRefe17.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -341,7 +341,7 @@ Partial Public Class C1
 
 
         ' 35-pixel tiles: tile 15 starts at x = 525, so the strip needs at least 560 pixels.
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm35.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm35.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -359,7 +359,7 @@ Partial Public Class C1
 
         'Jetzt Mark hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELMark35.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELMark35.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -377,7 +377,7 @@ Partial Public Class C1
 
         'Jetzt Block hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELBlock35.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELBlock35.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -395,7 +395,7 @@ Partial Public Class C1
 
         'Jetzt Fehl hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELFehl35.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELFehl35.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -414,7 +414,7 @@ Partial Public Class C1
 
         'Jetzt Refe hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELRefe35.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELRefe35.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -437,7 +437,7 @@ Partial Public Class C1
         h01_BildHoch = 51
 
         ' 51-pixel tiles: tile 15 starts at x = 765, so the strip needs at least 816 pixels.
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELNorm51.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELNorm51.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -455,7 +455,7 @@ Partial Public Class C1
 
         'Jetzt Mark hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELMark51.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELMark51.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -473,7 +473,7 @@ Partial Public Class C1
 
         'Jetzt Block hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELBlock51.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELBlock51.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -491,7 +491,7 @@ Partial Public Class C1
 
         'Jetzt Fehl hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELFehl51.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELFehl51.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -510,7 +510,7 @@ Partial Public Class C1
 
         'Refe hinkopieren
 
-        h02_Memo = CType(System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\TELLAVELRefe51.png"), System.Drawing.Bitmap) 'Zum hinkopieren
+        h02_Memo = CType(System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\TELLAVELRefe51.png")), System.Drawing.Bitmap) 'Zum hinkopieren
 
         h05_Memo = 0
 
@@ -528,25 +528,25 @@ Partial Public Class C1
 
         'Kopfsymbole laden
 
-        KoSym_Bild(0, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Diag_Links_Oben.bmp")
-        KoSym_Bild(1, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Diag_Rechts_Oben.bmp")
-        KoSym_Bild(2, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Diag_Links_Unten.bmp")
-        KoSym_Bild(3, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Diag_Rechts_Unten.bmp")
+        KoSym_Bild(0, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Diag_Links_Oben.bmp"))
+        KoSym_Bild(1, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Diag_Rechts_Oben.bmp"))
+        KoSym_Bild(2, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Diag_Links_Unten.bmp"))
+        KoSym_Bild(3, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Diag_Rechts_Unten.bmp"))
 
-        KoSym_Bild(4, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Links.bmp")
-        KoSym_Bild(5, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Oben.bmp")
-        KoSym_Bild(6, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Rechts.bmp")
-        KoSym_Bild(7, 0) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopNorm_Unten.bmp")
+        KoSym_Bild(4, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Links.bmp"))
+        KoSym_Bild(5, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Oben.bmp"))
+        KoSym_Bild(6, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Rechts.bmp"))
+        KoSym_Bild(7, 0) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopNorm_Unten.bmp"))
 
-        KoSym_Bild(0, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Diag_Links_Oben.bmp")
-        KoSym_Bild(1, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Diag_Rechts_Oben.bmp")
-        KoSym_Bild(2, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Diag_Links_Unten.bmp")
-        KoSym_Bild(3, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Diag_Rechts_Unten.bmp")
+        KoSym_Bild(0, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Diag_Links_Oben.bmp"))
+        KoSym_Bild(1, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Diag_Rechts_Oben.bmp"))
+        KoSym_Bild(2, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Diag_Links_Unten.bmp"))
+        KoSym_Bild(3, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Diag_Rechts_Unten.bmp"))
 
-        KoSym_Bild(4, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Links.bmp")
-        KoSym_Bild(5, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Oben.bmp")
-        KoSym_Bild(6, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Rechts.bmp")
-        KoSym_Bild(7, 1) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\KopMark_Unten.bmp")
+        KoSym_Bild(4, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Links.bmp"))
+        KoSym_Bild(5, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Oben.bmp"))
+        KoSym_Bild(6, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Rechts.bmp"))
+        KoSym_Bild(7, 1) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\KopMark_Unten.bmp"))
 
 
         'Pfeile für "Anfahren links" und "Anfahren rechts" auf der Gleisbilddarstellung laden
@@ -554,67 +554,75 @@ Partial Public Class C1
         ''07.01.08 müssen so geladen bleiben (sonst "schwarze" Pfeile) , weil zu gleicher Zeit
         '           gezeichnet = gelesen wird.
         ''Im Debug-Modus kann es kurzfristig passieren, dass ein schwarzer Pfeil dargestellt wird.
-        Pfeil_links_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_links_Aktiv.bmp")
-        Pfeil_links_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_links_Deakt.bmp")
-        Pfeil_rechts_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_rechts_Aktiv.bmp")
-        Pfeil_rechts_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_rechts_Deakt.bmp")
+        Pfeil_links_Aktiv = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_links_Aktiv.bmp"))
+        Pfeil_links_Deakt = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_links_Deakt.bmp"))
+        Pfeil_rechts_Aktiv = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_rechts_Aktiv.bmp"))
+        Pfeil_rechts_Deakt = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_rechts_Deakt.bmp"))
 
         'Pfeile um Gleisbild zu scrollen laden
-        Pfeil_oben_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_oben_Aktiv.bmp")
-        Pfeil_oben_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_oben_Deakt.bmp")
-        Pfeil_unten_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_unten_Aktiv.bmp")
-        Pfeil_unten_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Pfeil_unten_Deakt.bmp")
+        Pfeil_oben_Aktiv = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_oben_Aktiv.bmp"))
+        Pfeil_oben_Deakt = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_oben_Deakt.bmp"))
+        Pfeil_unten_Aktiv = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_unten_Aktiv.bmp"))
+        Pfeil_unten_Deakt = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Pfeil_unten_Deakt.bmp"))
 
         'Bei Programmstart die alte Festlegung der Dreh- und Spiegelungssymbole lesen
 
         P94_DrehsymboleLesen() 'Lesen der Festlegung der Dreh- und Spiegelungssymbole
 
         'Lesen der Dreh- und Spiegelungssymbole
-        DrSym_Grund = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymDreh_Grund.bmp") 'Bild-Background hier kopieren
-        DrSym_KippHori = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymDreh_Kippen_Hori.bmp") 'Bild-Background hier kopieren
-        DrSym_KippVert = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymDreh_Kippen_Vert.bmp") 'Bild-Background hier kopieren
+        DrSym_Grund = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymDreh_Grund.bmp")) 'Bild-Background hier kopieren
+        DrSym_KippHori = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymDreh_Kippen_Hori.bmp")) 'Bild-Background hier kopieren
+        DrSym_KippVert = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymDreh_Kippen_Vert.bmp")) 'Bild-Background hier kopieren
 
         'Zoom "+" und "-" auf Gleisbilddarstellung laden
         ''07.01.08 müssen so geladen bleiben (sonst "schwarze" Pfeile) , weil zu gleicher Zeit
         '           gezeichnet = gelesen wird.
         ''Im Debug-Modus kann es kurzfristig passieren, dass ein schwarzer Pfeil dargestellt wird.
-        Sym_ZoomPlus_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Zoom_Plus_Aktiv.bmp")
-        Sym_ZoomMinus_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Zoom_Minus_Aktiv.bmp")
-        Sym_ZoomPlus_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Zoom_Plus_Deakt.bmp")
-        Sym_ZoomMinus_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Zoom_Minus_Deakt.bmp")
-        Sym_Loesch_Aktiv = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymMark_Loesch.bmp")
-        Sym_Loesch_Deakt = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\SymNorm_Loesch.bmp")
+        Sym_ZoomPlus_Aktiv = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Sym_Zoom_Plus_Aktiv.bmp"))
+        Sym_ZoomMinus_Aktiv = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Sym_Zoom_Minus_Aktiv.bmp"))
+        Sym_ZoomPlus_Deakt = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Sym_Zoom_Plus_Deakt.bmp"))
+        Sym_ZoomMinus_Deakt = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Sym_Zoom_Minus_Deakt.bmp"))
+        Sym_Loesch_Aktiv = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymMark_Loesch.bmp"))
+        Sym_Loesch_Deakt = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\SymNorm_Loesch.bmp"))
 
 
         'Beim Programm-Strat die Grund-Symbole laden, die zeichnet werden sollen.
 
         'Einlesen entweder aus Grafik-Dateien
 
-        GlSym_Grund(0) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm12_Grund.bmp") 'Bild-Background ins Feld laden
-        GlSym_Grund(1) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm17_Grund.bmp") 'Bild-Background ins Feld laden
-        GlSym_Grund(2) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm35_Grund.bmp") 'Bild-Background ins Feld laden
-        GlSym_Grund(3) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm51_Grund.bmp") 'Bild-Background ins Feld laden
+        GlSym_Grund(0) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm12_Grund.bmp")) 'Bild-Background ins Feld laden
+        GlSym_Grund(1) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm17_Grund.bmp")) 'Bild-Background ins Feld laden
+        GlSym_Grund(2) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm35_Grund.bmp")) 'Bild-Background ins Feld laden
+        GlSym_Grund(3) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm51_Grund.bmp")) 'Bild-Background ins Feld laden
 
         ' These are separate objects from GlSym_Grund, even for the same files, so drawing into
         ' one set leaves the other unchanged. Index 4 holds the rotation background, so GlSym_Temp
         ' needs one slot more than GlSym_Grund.
-        GlSym_Temp(0) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm12_Grund.bmp") 'Bild-Background ins Feld laden
-        GlSym_Temp(1) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm17_Grund.bmp") 'Bild-Background ins Feld laden
-        GlSym_Temp(2) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm35_Grund.bmp") 'Bild-Background ins Feld laden
-        GlSym_Temp(3) = Image.FromFile(Pfad_PlanEx + "Symbole\SymNorm51_Grund.bmp") 'Bild-Background ins Feld laden
-        GlSym_Temp(4) = Image.FromFile(Pfad_PlanEx + "Symbole\SymDreh_Grund.bmp") 'Bild-Background ins Feld laden
+        GlSym_Temp(0) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm12_Grund.bmp")) 'Bild-Background ins Feld laden
+        GlSym_Temp(1) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm17_Grund.bmp")) 'Bild-Background ins Feld laden
+        GlSym_Temp(2) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm35_Grund.bmp")) 'Bild-Background ins Feld laden
+        GlSym_Temp(3) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymNorm51_Grund.bmp")) 'Bild-Background ins Feld laden
+        GlSym_Temp(4) = Image.FromFile(SystemPfad(Pfad_PlanEx + "Symbole\SymDreh_Grund.bmp")) 'Bild-Background ins Feld laden
 
 
         'Bei Programm-Strat die Cursor-Symbole laden
 
-        Sym_CursorFrage = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Sym_FrageTELLAVEL_Klein.bmp")
+        Sym_CursorFrage = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Sym_FrageTELLAVEL_Klein.bmp"))
 
-        Sym_CursorHaken = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\Sym_HakenTELLAVEL_Klein.bmp")
+        Sym_CursorHaken = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\Sym_HakenTELLAVEL_Klein.bmp"))
 
 
         'Nur vorläufig eingebaut
         ZoomStufe = 2
     End Sub
+
+    ''' <summary>
+    ''' Image.FromFile hands the path to GDI+ unchanged, so the "\" of the paths built here becomes
+    ''' the system's own separator first.
+    ''' </summary>
+    Public Shared Function SystemPfad(ByVal Pfad As String) As String
+        Return Pfad.Replace("\"c, IO.Path.DirectorySeparatorChar)
+    End Function
 
 
 End Class

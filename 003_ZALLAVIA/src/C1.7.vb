@@ -160,10 +160,10 @@ Partial Public Class C1
 
         '**************************************************************
         Dim i As Short = 1
-        ' Each "\" discards the text collected so far, so only the last path segment remains:
-        ' "D:\Anlagen\Test.anl3" gives "Test".
+        ' Each "\" (or the system's own separator) discards the text collected so far, so only the
+        ' last path segment remains: "D:\Anlagen\Test.anl3" gives "Test".
         Do
-            If Mid(EEPAnl_PfadUndName, i, 1) = "\" Then
+            If Mid(EEPAnl_PfadUndName, i, 1) = "\" Or Mid(EEPAnl_PfadUndName, i, 1) = IO.Path.DirectorySeparatorChar Then
                 TELLAVEL_Anlage = Nothing
             Else
                 TELLAVEL_Anlage = TELLAVEL_Anlage + Mid(EEPAnl_PfadUndName, i, 1)

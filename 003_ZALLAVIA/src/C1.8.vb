@@ -427,24 +427,24 @@ Partial Public Class C1
         Do
             ' The path is concatenated directly, so Pfad_PlanEx must end with a directory
             ' separator.
-            DrSym_Bild(0, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Gerade.bmp")
-            DrSym_Bild(1, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Bogen.bmp")
-            DrSym_Bild(2, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Diag_Diagonal.bmp")
-            DrSym_Bild(3, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Ende.bmp")
-            DrSym_Bild(4, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Abzw_Gerade.bmp")
-            DrSym_Bild(5, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Abzw_Diagonal.bmp")
-            DrSym_Bild(6, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Dreiweg.bmp")
-            DrSym_Bild(7, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Verzweig.bmp")
-            DrSym_Bild(8, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Kreuz.bmp")
-            DrSym_Bild(9, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_DiagKreuz.bmp")
-            DrSym_Bild(10, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_BahnSt1.bmp")
-            DrSym_Bild(11, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_BahnSt2.bmp")
+            DrSym_Bild(0, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Gerade.bmp"))
+            DrSym_Bild(1, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Bogen.bmp"))
+            DrSym_Bild(2, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Diag_Diagonal.bmp"))
+            DrSym_Bild(3, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Ende.bmp"))
+            DrSym_Bild(4, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Abzw_Gerade.bmp"))
+            DrSym_Bild(5, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Abzw_Diagonal.bmp"))
+            DrSym_Bild(6, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Dreiweg.bmp"))
+            DrSym_Bild(7, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Verzweig.bmp"))
+            DrSym_Bild(8, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Kreuz.bmp"))
+            DrSym_Bild(9, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_DiagKreuz.bmp"))
+            DrSym_Bild(10, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_BahnSt1.bmp"))
+            DrSym_Bild(11, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_BahnSt2.bmp"))
             ' Symbols 12 and 13 reuse the straight image, and 14 and 15 reuse the diagonal
             ' image.
-            DrSym_Bild(12, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Gerade.bmp")
-            DrSym_Bild(13, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Gerade.bmp")
-            DrSym_Bild(14, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Diag_Diagonal.bmp")
-            DrSym_Bild(15, Zähler) = System.Drawing.Image.FromFile(Pfad_PlanEx & "Symbole\" & "SymDreh_Diag_Diagonal.bmp")
+            DrSym_Bild(12, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Gerade.bmp"))
+            DrSym_Bild(13, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Gerade.bmp"))
+            DrSym_Bild(14, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Diag_Diagonal.bmp"))
+            DrSym_Bild(15, Zähler) = System.Drawing.Image.FromFile(SystemPfad(Pfad_PlanEx & "Symbole\" & "SymDreh_Diag_Diagonal.bmp"))
             Zähler = Zähler + 1
         Loop Until Zähler > 3
     End Sub

@@ -27,8 +27,9 @@ Partial Public Class C1
     Public Shared Sub P98_FehlerBehandlungGrundstellen()
 
         Fehl_Detail = False
-        ' Fehl_Inserts must already be allocated. Only element 0 is cleared.
-        Fehl_Inserts(0) = Nothing
+        ' Fehl_Inserts must already be allocated. All its elements are cleared, so Form9 shows no
+        ' insert of an earlier message.
+        Array.Clear(Fehl_Inserts, 0, Fehl_Inserts.Length)
         Fehl_KzOpt1 = False
         Fehl_TextOpt1 = Nothing
         Fehl_KzOpt2 = False

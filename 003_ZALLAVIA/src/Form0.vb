@@ -94,10 +94,12 @@ Public Class Form0
     End Sub
 
 
-    Private Sub Form0_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub Form0_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If KzEnde Then ' Programm geordnet zu Ende gehen
         Else ' Programmabbruch
             P99_ProgrammEnde()
+            ' P99_ProgrammEnde closes the form itself when the program ends; with "Nein" it stays open.
+            e.Cancel = True
         End If
     End Sub
 
@@ -186,10 +188,11 @@ Public Class Form0
 
 
     Private Sub HandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HandbuchToolStripMenuItem.Click
-        ' Only the reader's file is checked. The manual path is passed to it as the argument.
+        ' Only the reader's file is checked. The manual path is passed to it as the argument, in
+        ' quotes and with the system's own separator.
         If IO.File.Exists(Pfad_PDF) Then
             'Es existiert ein Reader.
-            Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx_GBSE10.pdf")
+            Process.Start(Pfad_PDF, """" & SystemPfad(Pfad_PlanEx & "PlanEx_GBSE10.pdf") & """")
 
         Else   'File nicht vorhanden - Fehlermeldung generieren
             P93_TextHandbuchReaderFehlt()
@@ -665,7 +668,7 @@ Public Class Form0
             End If
         End If
 
-        ' Set before Close so that the FormClosed handler raised by Close does not run this
+        ' Set before Close so that the FormClosing handler raised by Close does not run this
         ' procedure again.
         KzEnde = True
 

@@ -589,18 +589,22 @@ Module Module2
         Ziel.text = Wert2
 
     End Sub
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (
+    Private Function GetPrivateProfileString(
         ByVal lpApplicationName As String,
         ByVal lpSchlüsselName As String,
         ByVal lpDefault As String,
-        ByVal lpReturnedString As String,
+        ByRef lpReturnedString As String,
         ByVal nSize As Int32,
         ByVal lpFileName As String) As Int32
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (
+        Return Kernel32.GetPrivateProfileString(lpApplicationName, lpSchlüsselName, lpDefault, lpReturnedString, nSize, lpFileName)
+    End Function
+    Public Function WritePrivateProfileString(
          ByVal lpApplicationName As String,
          ByVal lpKeyName As String,
          ByVal lpString As String,
          ByVal lpFileName As String) As Int32
+        Return Kernel32.WritePrivateProfileString(lpApplicationName, lpKeyName, lpString, lpFileName)
+    End Function
     ''' <summary>
     ''' Reads a numeric INI entry as a string. A missing key comes back with length 0, so the
     ''' conversion fails, the error is swallowed and "0" is returned. Callers use 0 to mean the key

@@ -51,6 +51,8 @@ Partial Public Class frm_Haupt
             VersionsStand = EEPDaten(2).ToString()
         End If
 
+        ' The splash screen loaded before the version was known.
+        frm_Begruessung.Label3.Text = "für EEP " & EEPVersion & "." & VersionsStand
         If Sprache = "de-DE" Then
             frm_Begruessung.Label5.Text = "Einlesen der Verzeichnisse"
         Else

@@ -7,8 +7,9 @@ set -euo pipefail
 here="$(cd "$(dirname "$0")" && pwd)"
 root="$(cd "$here/../.." && pwd)"
 dir="$(mkdir -p "$1" && cd "$1" && pwd)"
-rm -rf "$dir/Resourcen" "$dir/registry"
+rm -rf "$dir/Resourcen" "$dir/Resourcen.unp" "$dir/registry"
 cp -r "$here/Resourcen" "$dir/Resourcen"
+cp -r "$here/Resourcen.unp" "$dir/Resourcen.unp"
 if [ -d "$root/003_ZALLAVIA/data" ]; then
   mkdir -p "$dir/Resourcen/ZALLAVIA"
   cp -r "$root/003_ZALLAVIA/data/." "$dir/Resourcen/ZALLAVIA/"

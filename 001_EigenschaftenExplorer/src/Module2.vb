@@ -248,7 +248,7 @@ Module Module2
                                                       fGear9,
                                                       fGear10))
         Else
-            fWeight = Replace(IniLesenVehicle(DateinameINI, "Override_Vehicle", "Weight"), ",", ".")
+            fWeight = IniLesenVehicle(DateinameINI, "Override_Vehicle", "Weight")
             fMaxBreaks = IniLesenVehicle(DateinameINI, "Override_Vehicle", "MaxBreaks")
             fBreaks = IniLesenVehicle(DateinameINI, "Override_Vehicle", "Breaks")
             frm_Haupt.txt_Gewicht.Text = fWeight
@@ -307,8 +307,7 @@ Module Module2
 
         End If
 
-        ' Gear 1 controls are only ever shown here. Gears 2 to 10 are hidden when their ratio is
-        ' 0.
+        ' Each gear's controls are shown when its ratio is not 0 and hidden otherwise.
         If fGear1 <> 0 Then
 
             frm_Haupt.t_Stufe1.Visible = True
@@ -317,7 +316,10 @@ Module Module2
             frm_Haupt.l_g1.Visible = True
 
         Else
-
+            frm_Haupt.t_Stufe1.Visible = False
+            frm_Haupt.txt_Stufe1.Visible = False
+            frm_Haupt.l_Stufe1.Visible = False
+            frm_Haupt.l_g1.Visible = False
         End If
         'Gang2
         If fGear2 <> 0 Then

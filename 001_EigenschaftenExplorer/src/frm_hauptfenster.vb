@@ -317,8 +317,7 @@ Partial Public Class frm_Haupt
 
         ' When the INI path contains ".UNP", the model was selected from the ".unp" location.
         ' Before writing, the INI and 3DM files are moved to the same path with ".UNP" removed.
-        ' That is the path the plain-path branch of the selection handler would build, in
-        ' uppercase.
+        ' That is the path the plain-path branch of the selection handler would build.
         Dim Datum3DM As DateTime = File.GetCreationTime(Dateiname3DM)
         Dim DatumINI As DateTime = File.GetCreationTime(DateinameINI)
         ' The Contains test is case-sensitive. It still matches because DateinameINI was built
@@ -335,13 +334,13 @@ Partial Public Class frm_Haupt
             'Unbedingt den Punkt incl. sind die Endungen immer Großbuchstaben!
             Dateiname3DM = UCase(Dateiname3DM)
             DateinameINI = UCase(DateinameINI)
-            xDateiINI = DateinameINI
-            xDateiDateiname3DM = Dateiname3DM
+            xDateiINI = Kernel32.Pfad(DateinameINI)
+            xDateiDateiname3DM = Kernel32.Pfad(Dateiname3DM)
             xDateinameINI = File.GetCreationTime(xDateiINI)
             xDateiname3DM = File.GetCreationTime(xDateiDateiname3DM)
             ' Replace removes every ".UNP" in the path, not only the prefix added on selection.
-            DateinameINI = Replace(DateinameINI, ".UNP", "")
-            Dateiname3DM = Replace(Dateiname3DM, ".UNP", "")
+            DateinameINI = Replace(xDateiINI, ".UNP", "", Compare:=CompareMethod.Text)
+            Dateiname3DM = Replace(xDateiDateiname3DM, ".UNP", "", Compare:=CompareMethod.Text)
             ' shortPath ends with the last backslash. The move happens only if that folder already
             ' exists, because no folder is created. Either way, the INI writes below go to the
             ' path without ".UNP".

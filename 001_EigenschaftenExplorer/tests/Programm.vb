@@ -36,6 +36,25 @@ Friend Module Programm
         Return f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray
     End Function
 
+    ''' <summary>
+    ''' Selects the category and then the model as a user does, and waits for the timer's read.
+    ''' </summary>
+    Friend Sub Waehlen(f As frm_Haupt, Kategorie As String, Modell As String)
+        f.TreeView1.SelectedNode = Knoten(f, "Rollmaterial-#-" & Kategorie)
+        f.ListView1.SelectedItems.Clear()
+        f.ListView1.Items.Cast(Of ListViewItem).First(Function(i) i.Text = Modell).Selected = True
+        Assert.Null(Meldung(Sub() Warten(Function() f.Tab_Eigenschaften.Enabled)))
+        Assert.True(f.Tab_Eigenschaften.Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' Moves a slider as the user does: the value changes and its Scroll event follows.
+    ''' </summary>
+    Friend Sub Schieben(Regler As TrackBar, Wert As Integer)
+        Regler.Value = Wert
+        GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Regler, {EventArgs.Empty})
+    End Sub
+
     Friend Sub Warten(Bedingung As Func(Of Boolean))
         Dim Ende As Date = Now.AddSeconds(10)
         Do Until Bedingung() OrElse Now > Ende

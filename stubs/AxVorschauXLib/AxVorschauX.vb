@@ -99,9 +99,10 @@ Namespace Global.AxVorschauXLib
 
         ' Reads the model file; Nothing when it cannot be read.
         Private Function Werte() As Dictionary(Of String, Single)
-            If Not File.Exists(FileName) Then Return Nothing
+            Dim Datei As String = Replace(FileName & "", "\", "/")
+            If Not File.Exists(Datei) Then Return Nothing
             Dim Ergebnis As New Dictionary(Of String, Single)(StringComparer.OrdinalIgnoreCase)
-            For Each Zeile As String In File.ReadAllLines(FileName)
+            For Each Zeile As String In File.ReadAllLines(Datei)
                 Dim Teile As String() = Zeile.Split("="c)
                 If Teile.Length = 2 AndAlso Not Zeile.TrimStart.StartsWith(";") Then
                     Ergebnis(Teile(0).Trim) = Single.Parse(Teile(1).Trim, CultureInfo.InvariantCulture)

@@ -4,9 +4,10 @@
 ' regard to case; the file is found as Windows finds it, with "\" or "/" between the parts and in
 ' any letter case; a missing key or file gives the default ("" for Nothing) and its length; a write
 ' creates the file, the section and the key as needed and returns 0 when it fails. The files are
-' ANSI text (code page 1252).
+' ANSI text (code page 1252) with Windows line ends.
 Imports System.IO
 Imports System.Text
+Imports System.Text.RegularExpressions
 
 Public Class Kernel32
 
@@ -42,7 +43,7 @@ Public Class Kernel32
             Zeilen.AddRange({"[" & lpApplicationName & "]", lpKeyName & "=" & lpString})
         End If
         Try
-            File.WriteAllLines(Pfad(lpFileName), Zeilen, Ansi)
+            File.WriteAllText(Pfad(lpFileName).Replace("\", "/"), String.Join(vbCrLf, Zeilen) & vbCrLf, Ansi)
             Return 1
         Catch ex As IOException
             Return 0
@@ -52,24 +53,25 @@ Public Class Kernel32
     End Function
 
     ''' <summary>
-    ''' The path as Windows finds it: "\" and "/" both separate the parts, and each existing folder
-    ''' or file is found in whatever letter case it has; a part that does not exist stays as written.
+    ''' The path as Windows finds it: each existing folder or file in it is found in whatever letter
+    ''' case it has, "\" and "/" both separating the parts; the separators are kept as written, and
+    ''' a part that does not exist stays as written. The save handler's move uses it too.
     ''' </summary>
     Public Shared Function Pfad(Datei As String) As String
-        Dim Ergebnis As String = If(Datei.StartsWith("\") OrElse Datei.StartsWith("/"), "/", "")
-        For Each Teil As String In Datei.Split("\"c, "/"c).Where(Function(t) t <> "")
-            Dim Ordner As String = If(Ergebnis = "", ".", Ergebnis)
-            Dim Treffer As String = Nothing
-            If Directory.Exists(Ordner) AndAlso Not File.Exists(Path.Combine(Ergebnis, Teil)) AndAlso Not Directory.Exists(Path.Combine(Ergebnis, Teil)) Then
-                Treffer = Directory.GetFileSystemEntries(Ordner).Select(AddressOf Path.GetFileName).FirstOrDefault(Function(n) Gleich(n, Teil))
+        Dim Ergebnis As String = ""
+        For Each Teil As String In Regex.Split(Datei, "([\\/]+)")
+            Dim Ordner As String = Ergebnis.Replace("\", "/")
+            If Teil = "" OrElse "\/".Contains(Teil(0)) OrElse Not Directory.Exists(If(Ordner = "", ".", Ordner)) OrElse File.Exists(Ordner & Teil) OrElse Directory.Exists(Ordner & Teil) Then
+                Ergebnis &= Teil
+            Else
+                Ergebnis &= If(Directory.GetFileSystemEntries(If(Ordner = "", ".", Ordner)).Select(AddressOf Path.GetFileName).FirstOrDefault(Function(n) Gleich(n, Teil)), Teil)
             End If
-            Ergebnis = Path.Combine(Ergebnis, If(Treffer, Teil))
         Next
         Return Ergebnis
     End Function
 
     Private Shared Function Lesen(Datei As String) As List(Of String)
-        Dim Gefunden As String = Pfad(Datei)
+        Dim Gefunden As String = Pfad(Datei).Replace("\", "/")
         Return If(File.Exists(Gefunden), File.ReadAllLines(Gefunden, Ansi).ToList, New List(Of String))
     End Function
 

@@ -1,6 +1,452 @@
 Partial Public Class C1
 
+    ''' <summary>
+    ''' Reads the layout file PRX_PfadUndAnl, as P13_TELLAVELPlanTabelleSpeichern writes it, back into
+    ''' the tables it came from: the EEP track table, start and target tracks, service plans with
+    ''' their conflicts, node and switch references, contacts and TELLAVELPlan entries. A missing
+    ''' file is reported and sets KzAbbruch; otherwise KzAbbruch is False.
+    ''' </summary>
     Public Shared Sub P11_PlanExAnlageLaden()
+        '**********************************************************************
+        'Subroutine:    P11_PlanExAnlageLaden
+        'Funktion: - Lesen der Anlagendaten aus der PRX-Datei in die Tabellen,
+        '            Gegenstück zu P13_TELLAVELPlanTabelleSpeichern
+        'Input:         PRX_PfadUndAnl
+        'Output:        KzAbbruch
+        'Aufruf:        Ruft auf   - P14_StaZiIndexErhoehen
+        '                           - P55_DienstPlanLoeschen
+        '                           - P92_ParmSeparieren
+        '                           - P97_Naechster_TELLAVEL_Index
+        '                           - P98_FehlerBehandlungGrundstellen
+        '                           - P99_FehlerBehandlung
+        '**********************************************************************
+        Dim Datei As IO.StreamReader
+        Dim sParm, sParmWert, sZeile, sTeil, sTeilWert As String
+        Dim x, w As Integer
+
+        KzAbbruch = False
+        PRXFile = PRX_PfadUndAnl
+        If Not IO.File.Exists(PRXFile) Then
+            Call C1.P98_FehlerBehandlungGrundstellen()
+            Fehl_Art = "A"
+            Fehl_Code = "A-G00-P1101"
+            Fehl_Inserts(0) = PRXFile
+            Call C1.P99_FehlerBehandlung()
+            KzAbbruch = True
+            Exit Sub
+        End If
+
+        '* Tabellen grundstellen, die nur teilweise aus der Datei gefüllt werden
+        Call P55_DienstPlanLoeschen(False)
+        StaZi_Ind = 0
+        Tak_Index = 0
+        TELLAVEL_Index = 0
+        WeiGruSt_SKM_Dim = 0
+        ReDim WeichenGrundSt_SKM(WeiGruSt_SKM_Dim)
+
+        Datei = IO.File.OpenText(PRXFile)
+        Do While Datei.Peek > -1
+            PRXSatz = Datei.ReadLine
+            Call P92_ParmSeparieren(PRXSatz, sParm, sParmWert)
+            ' A line that ends with "=" has an empty value, but P92 then returns the name as value.
+            If sParmWert = sParm Then sParmWert = ""
+            Select Case sParm
+                Case "PlxName"
+                    PRXName = sParmWert
+                Case "EEPName"
+                    EEPAnl_Name = sParmWert
+                Case "AnlLOX"
+                    EEPAnl_LOX = sParmWert
+                Case "AnlLOY"
+                    EEPAnl_LOY = sParmWert
+                Case "AnlRUX"
+                    EEPAnl_RUX = sParmWert
+                Case "AnlRUY"
+                    EEPAnl_RUY = sParmWert
+                Case "AktLOX"
+                    EEPAkt_LOX = sParmWert
+                Case "AktLOY"
+                    EEPAkt_LOY = sParmWert
+                Case "AktRUX"
+                    EEPAkt_RUX = sParmWert
+                Case "AktRUY"
+                    EEPAkt_RUY = sParmWert
+                Case "GleisDim"
+                    ' ReDim without Preserve also clears the optional fields of every track.
+                    EEP_Dim = sParmWert
+                    ReDim EEP_GleisId(EEP_Dim)
+                    ReDim EEP_GleisTyp(EEP_Dim)
+                    ReDim EEP_KeyId(EEP_Dim)
+                    ReDim EEP_Pos_X(EEP_Dim)
+                    ReDim EEP_Pos_Y(EEP_Dim)
+                    ReDim EEP_Dir_X(EEP_Dim)
+                    ReDim EEP_Dir_Y(EEP_Dim)
+                    ReDim EEP_Nor_X(EEP_Dim)
+                    ReDim EEP_Nor_Y(EEP_Dim)
+                    ReDim EEP_End_X(EEP_Dim)
+                    ReDim EEP_End_Y(EEP_Dim)
+                    ReDim EEP_Z(EEP_Dim)
+                    ReDim EEP_WinkelAnfang(EEP_Dim)
+                    ReDim EEP_WinkelEnde(EEP_Dim)
+                    ReDim EEP_Kruemmung(EEP_Dim)
+                    ReDim EEP_Radius(EEP_Dim)
+                    ReDim EEP_Laenge(EEP_Dim)
+                    ReDim EEP_LageAnfang(EEP_Dim)
+                    ReDim EEP_LageEnde(EEP_Dim)
+                    ReDim EEP_VerbAnf_MitID(EEP_Dim)
+                    ReDim EEP_VerbAnf_MitAS(EEP_Dim)
+                    ReDim EEP_VerbEnde_MitID(EEP_Dim)
+                    ReDim EEP_VerbEndA_MitID(EEP_Dim)
+                    ReDim EEP_VerbEndK_MitID(EEP_Dim)
+                    ReDim EEP_WeichenTyp(EEP_Dim)
+                    ReDim EEP_AnzWeichVerw(EEP_Dim)
+                    ReDim EEP_Kreuzung1Nr(EEP_Dim)
+                    ReDim EEP_AnzKreuz1Verw(EEP_Dim)
+                    ReDim EEP_Kreuzung2Nr(EEP_Dim)
+                    ReDim EEP_AnzKreuz2Verw(EEP_Dim)
+                    ReDim EEP_SignalKeyId(EEP_Dim)
+                    ReDim EEP_SignalRicht(EEP_Dim)
+                    ReDim EEP_SignalLage(EEP_Dim)
+                    ReDim EEP_SignalName(EEP_Dim)
+                    ReDim EEP_SignalPos(EEP_Dim)
+                    ReDim EEP_SignalKontZiel(EEP_Dim)
+                    ReDim EEP_SignalRiUm(EEP_Dim)
+                    ReDim EEP_SignalStellung(EEP_Dim)
+                    ReDim EEP_SignalWirkDis(EEP_Dim)
+                    ReDim EEP_SignalStopAt(EEP_Dim)
+                    ReDim EEP_SignalDelay(EEP_Dim)
+                    ReDim EEP_SignalActDelay(EEP_Dim)
+                    ReDim EEP_KzStartGleis(EEP_Dim)
+                    ReDim EEP_KzZielSignalInd(EEP_Dim)
+                    ReDim EEP_AnzMerker(EEP_Dim)
+                    ReDim EEP_Plx_Symbol(EEP_Dim)
+                    ReDim EEP_Plx_Ausrichtung(EEP_Dim)
+                    ReDim EEP_Plx_SchaltFolge(EEP_Dim)
+                Case "NextGleisInd"
+                    EEP_Ind = sParmWert
+                Case "LfdGlNr"
+                    ' All following track lines up to the next LfdGlNr belong to this slot.
+                    x = sParmWert
+                Case "GleisID"
+                    EEP_GleisId(x) = sParmWert
+                Case "GleisTyp"
+                    EEP_GleisTyp(x) = sParmWert
+                Case "KeyID"
+                    EEP_KeyId(x) = sParmWert
+                Case "PosX"
+                    EEP_Pos_X(x) = sParmWert / 1000000
+                Case "PosY"
+                    EEP_Pos_Y(x) = sParmWert / 1000000
+                Case "DirX"
+                    EEP_Dir_X(x) = sParmWert / 1000000
+                Case "DirY"
+                    EEP_Dir_Y(x) = sParmWert / 1000000
+                Case "NorX"
+                    EEP_Nor_X(x) = sParmWert / 1000000
+                Case "NorY"
+                    EEP_Nor_Y(x) = sParmWert / 1000000
+                Case "EndX"
+                    EEP_End_X(x) = sParmWert / 1000000
+                Case "EndY"
+                    EEP_End_Y(x) = sParmWert / 1000000
+                Case "EEPZ"
+                    EEP_Z(x) = sParmWert / 100
+                Case "WinkelAnfang"
+                    EEP_WinkelAnfang(x) = sParmWert / 1000000
+                Case "WinkelEnde"
+                    EEP_WinkelEnde(x) = sParmWert / 1000000
+                Case "Kruemmung"
+                    EEP_Kruemmung(x) = sParmWert / 1000000
+                Case "Radius"
+                    EEP_Radius(x) = sParmWert / 1000000
+                Case "Laenge"
+                    EEP_Laenge(x) = sParmWert / 1000000
+                Case "LageAnfang"
+                    EEP_LageAnfang(x) = sParmWert
+                Case "LageEnde"
+                    EEP_LageEnde(x) = sParmWert
+                Case "VerbAnfMitID"
+                    EEP_VerbAnf_MitID(x) = sParmWert
+                Case "VerbAnfMitAS"
+                    EEP_VerbAnf_MitAS(x) = sParmWert
+                Case "VerbEndeMitID"
+                    EEP_VerbEnde_MitID(x) = sParmWert
+                Case "VerbEndAMitID"
+                    EEP_VerbEndA_MitID(x) = sParmWert
+                Case "VerbEndKMitID"
+                    EEP_VerbEndK_MitID(x) = sParmWert
+                Case "WeichenTyp"
+                    EEP_WeichenTyp(x) = sParmWert
+                Case "AnzWeichVerw"
+                    EEP_AnzWeichVerw(x) = sParmWert
+                Case "Kreuzung1Nr"
+                    EEP_Kreuzung1Nr(x) = sParmWert
+                Case "AnzKreuz1Verw"
+                    EEP_AnzKreuz1Verw(x) = sParmWert
+                Case "Kreuzung2Nr"
+                    EEP_Kreuzung2Nr(x) = sParmWert
+                Case "AnzKreuz2Verw"
+                    EEP_AnzKreuz2Verw(x) = sParmWert
+                Case "SignalKeyId"
+                    EEP_SignalKeyId(x) = sParmWert
+                Case "SignalRicht"
+                    EEP_SignalRicht(x) = sParmWert
+                Case "SignalName"
+                    EEP_SignalName(x) = sParmWert
+                Case "SignalKontZiel"
+                    EEP_SignalKontZiel(x) = sParmWert
+                Case "SignalPos"
+                    ' The "00000.00" fields carry the decimal separator of the culture that wrote them.
+                    EEP_SignalPos(x) = sParmWert
+                Case "SignalWirkDis"
+                    EEP_SignalWirkDis(x) = sParmWert
+                Case "SignalLage"
+                    EEP_SignalLage(x) = sParmWert
+                Case "SignalStellung"
+                    EEP_SignalStellung(x) = sParmWert
+                Case "SignalStopAt"
+                    EEP_SignalStopAt(x) = sParmWert / 100
+                Case "SignalDelay"
+                    EEP_SignalDelay(x) = sParmWert
+                Case "SignalActDelay"
+                    EEP_SignalActDelay(x) = sParmWert
+                Case "SignalRiUm"
+                    EEP_SignalRiUm(x) = (sParmWert = "J")
+                Case "KzStartGleis"
+                    EEP_KzStartGleis(x) = (sParmWert = "J")
+                Case "KzZielGleis"
+                    EEP_KzZielSignalInd(x) = (sParmWert = "J")
+                Case "PlxSymbol"
+                    EEP_Plx_Symbol(x) = sParmWert
+                Case "PlxAusrichtung"
+                    EEP_Plx_Ausrichtung(x) = sParmWert
+                Case "PlxSchaltFolge"
+                    EEP_Plx_SchaltFolge(x) = sParmWert
+
+                Case "StaZiGleis"
+                    ' X=nnn,Y=nnn,Richtung=x[,SigTyp=M|E,Signal=name]
+                    StaZi_Gleis_X(StaZi_Ind) = Mid(sParmWert, 3, 3)
+                    StaZi_Gleis_Y(StaZi_Ind) = Mid(sParmWert, 9, 3)
+                    StaZi_SignalRicht(StaZi_Ind) = Mid(sParmWert, 22, 1)
+                    StaZi_SigKzFunc(StaZi_Ind) = (Mid(sParmWert, 31, 1) = "M")
+                    StaZi_Signal(StaZi_Ind) = Mid(sParmWert, 40)
+                    Call P14_StaZiIndexErhoehen()
+                Case "AnzStrassenSKM"
+                    AnzSteuerGleise = sParmWert
+                Case "WchenGrdStMFuer"
+                    x = Mid(sParmWert, 1, 5)
+                    If x > WeiGruSt_SKM_Dim Then
+                        WeiGruSt_SKM_Dim = x
+                        ReDim Preserve WeichenGrundSt_SKM(WeiGruSt_SKM_Dim)
+                    End If
+                    ' P13 writes the mark "X" as "F".
+                    If Mid(sParmWert, 7, 1) = "F" Then WeichenGrundSt_SKM(x) = "X" Else WeichenGrundSt_SKM(x) = "A"
+                Case "DienstPlanNextIndex"
+                    DiPla_Index = sParmWert
+                Case "DienstPlanKonflDim"
+                    ' K=nnn,nnn,nnn,nnn,W=nnn,nnn,nnn,nnn,P=nnn,000,000,000
+                    DiPla_DimKnoten = Mid(sParmWert, 3, 3)
+                    DiPla_DimGemKnoten = Mid(sParmWert, 7, 3)
+                    DiPla_DimKnoWeg1 = Mid(sParmWert, 11, 3)
+                    DiPla_DimKnoWeg2 = Mid(sParmWert, 15, 3)
+                    DiPla_DimWeichen = Mid(sParmWert, 21, 3)
+                    DiPla_DimGemWeichen = Mid(sParmWert, 25, 3)
+                    DiPla_DimWeichWeg1 = Mid(sParmWert, 29, 3)
+                    DiPla_DimWeichWeg2 = Mid(sParmWert, 33, 3)
+                    DiPla_DimPassZie = Mid(sParmWert, 39, 3)
+                    ReDim DiPla_KonfliktKnoten(100, DiPla_DimKnoten)
+                    ReDim DiPla_GemKnotenKonflikte(100, DiPla_DimGemKnoten)
+                    ReDim DiPla_KonfliktKnoWeg1(100, DiPla_DimKnoWeg1)
+                    ReDim DiPla_KonfliktKnoWeg2(100, DiPla_DimKnoWeg2)
+                    ReDim DiPla_KonfliktWeichen(100, DiPla_DimWeichen)
+                    ReDim DiPla_GemWeichenKonflikte(100, DiPla_DimGemWeichen)
+                    ReDim DiPla_KonfliktWeichWeg1(100, DiPla_DimWeichWeg1)
+                    ReDim DiPla_KonfliktWeichWeg2(100, DiPla_DimWeichWeg2)
+                    ReDim DiPla_KonfliktPassZie(100, DiPla_DimPassZie)
+                Case "DienstPlanAnzWeiRef"
+                    Wei_Dim = sParmWert
+                    ReDim Wei_AnzProWeiche(Wei_Dim)
+                    ReDim Wei_PosX(Wei_Dim)
+                    ReDim Wei_PosY(Wei_Dim)
+                Case "DienstPlanAnzKnoRef"
+                    Kno_Dim = sParmWert
+                    ReDim Kno_AnzProKnoten(Kno_Dim)
+                    ReDim Kno_LoeQA_PosX(Kno_Dim)
+                    ReDim Kno_LoeQA_PosY(Kno_Dim)
+                    ReDim Kno_LoeQB_PosX(Kno_Dim)
+                    ReDim Kno_LoeQB_PosY(Kno_Dim)
+                    ReDim Kno_LoeQC_PosX(Kno_Dim)
+                    ReDim Kno_LoeQC_PosY(Kno_Dim)
+                    ReDim Kno_LoeQD_PosX(Kno_Dim)
+                    ReDim Kno_LoeQD_PosY(Kno_Dim)
+                Case "KnotenReferenz"
+                    x = Mid(sParmWert, 10, 3)
+                    Kno_AnzProKnoten(x) = Mid(sParmWert, 21, 4)
+                    Kno_LoeQA_PosX(x) = Mid(sParmWert, 32, 3)
+                    Kno_LoeQA_PosY(x) = Mid(sParmWert, 42, 3)
+                    Kno_LoeQB_PosX(x) = Mid(sParmWert, 52, 3)
+                    Kno_LoeQB_PosY(x) = Mid(sParmWert, 62, 3)
+                    Kno_LoeQC_PosX(x) = Mid(sParmWert, 72, 3)
+                    Kno_LoeQC_PosY(x) = Mid(sParmWert, 82, 3)
+                    Kno_LoeQD_PosX(x) = Mid(sParmWert, 92, 3)
+                    Kno_LoeQD_PosY(x) = Mid(sParmWert, 102, 3)
+                Case "WeichenReferenz"
+                    x = Mid(sParmWert, 10, 3)
+                    Wei_AnzProWeiche(x) = Mid(sParmWert, 21, 4)
+                    Wei_PosX(x) = Mid(sParmWert, 31, 3)
+                    Wei_PosY(x) = Mid(sParmWert, 40, 3)
+
+                Case "DienstPlan"
+                    ' Index=nnn, then one field, or ZielGleisIndex=000, and one field of the target
+                    x = Mid(sParmWert, 7, 3)
+                    sZeile = Mid(sParmWert, 11)
+                    Call P92_ParmSeparieren(sZeile, sTeil, sTeilWert)
+                    If sTeil = "ZielGleisIndex" Then
+                        sZeile = Mid(sZeile, 20)
+                        Call P92_ParmSeparieren(sZeile, sTeil, sTeilWert)
+                    End If
+                    Select Case sTeil
+                        Case "StartGleis"
+                            DiPla_StartGleis(x) = sTeilWert
+                        Case "RichtUmkehr"
+                            DiPla_RichtUmkehr(x) = sTeilWert
+                        Case "Verzoegerung"
+                            DiPla_Verzoegerung(x) = sTeilWert
+                        Case "WendeVerz"
+                            DiPla_WendeVerz(x) = sTeilWert
+                        Case "SigStHalt"
+                            DiPla_SigStHalt(x) = sTeilWert
+                        Case "SigStFahrt"
+                            DiPla_SigStFahrt(x) = sTeilWert
+                        Case "Sigkmh"
+                            DiPla_Sigkmh(x) = sTeilWert
+                        Case "SFoZiHalt"
+                            DiPla_SigStFoZiHalt(x) = sTeilWert
+                        Case "SFoZiFahrt"
+                            DiPla_SigStFoZiFahrt(x) = sTeilWert
+                        Case "SigFokmh"
+                            DiPla_SigFokmh(x) = sTeilWert
+                        Case "SigRicht"
+                            DiPla_SigRichtung(x) = sTeilWert
+                        Case "ZielGleis"
+                            DiPla_ZielGleise(x) = sTeilWert
+                        Case "WegIndex"
+                            ' WegIndex=nnn,X=nnn,Y=nnn,N=n,M=n,S=n,V=x,W=x,R=x,K=000
+                            w = Mid(sZeile, 10, 3)
+                            ' P13 writes the path rows 0 to DiPla_DimWeg - 1, so the bound covers the
+                            ' highest row read.
+                            If w >= DiPla_DimWeg Then
+                                DiPla_DimWeg = w + 1
+                                ReDim Preserve DiPla_Weg_X(100, DiPla_DimWeg)
+                                ReDim Preserve DiPla_Weg_Y(100, DiPla_DimWeg)
+                                ReDim Preserve DiPla_Weg_N(100, DiPla_DimWeg)
+                                ReDim Preserve DiPla_Weg_M(100, DiPla_DimWeg)
+                                ReDim Preserve DiPla_Weg_S(100, DiPla_DimWeg)
+                                ReDim Preserve DiPla_Weg_V(100, DiPla_DimWeg)
+                                ReDim Preserve DiPla_Weg_W(100, DiPla_DimWeg)
+                                ReDim Preserve DiPla_Weg_R(100, DiPla_DimWeg)
+                            End If
+                            DiPla_Weg_X(x, w) = Mid(sZeile, 16, 3)
+                            DiPla_Weg_Y(x, w) = Mid(sZeile, 22, 3)
+                            DiPla_Weg_N(x, w) = (Mid(sZeile, 28, 1) = "1")
+                            DiPla_Weg_M(x, w) = (Mid(sZeile, 32, 1) = "1")
+                            DiPla_Weg_S(x, w) = (Mid(sZeile, 36, 1) = "1")
+                            DiPla_Weg_V(x, w) = Mid(sZeile, 40, 1)
+                            DiPla_Weg_W(x, w) = Mid(sZeile, 44, 1)
+                            DiPla_Weg_R(x, w) = Mid(sZeile, 48, 1)
+                        Case "KKAIndex"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_KonfliktKnoten(x, w) = Mid(sZeile, 23, 3)
+                        Case "KKGIndex"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_GemKnotenKonflikte(x, w) = Mid(sZeile, 23, 3)
+                        Case "KK1Index"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_KonfliktKnoWeg1(x, w) = Mid(sZeile, 23, 3)
+                        Case "KK2Index"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_KonfliktKnoWeg2(x, w) = Mid(sZeile, 23, 3)
+                        Case "KWAIndex"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_KonfliktWeichen(x, w) = Mid(sZeile, 23, 3)
+                        Case "KWGIndex"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_GemWeichenKonflikte(x, w) = Mid(sZeile, 23, 3)
+                        Case "KW1Index"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_KonfliktWeichWeg1(x, w) = Mid(sZeile, 23, 3)
+                        Case "KW2Index"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_KonfliktWeichWeg2(x, w) = Mid(sZeile, 23, 3)
+                        Case "KPAIndex"
+                            w = Mid(sZeile, 10, 3)
+                            DiPla_KonfliktPassZie(x, w) = Mid(sZeile, 23, 3)
+                    End Select
+
+                Case "TELLAVELAnzZeilen"
+                    TELLAVEL_AnzZeilen = sParmWert
+                Case "Kontakt"
+                    ' The contacts are numbered from 0 without gaps.
+                    x = Mid(sParmWert, 4, 5)
+                    If x >= Tak_Dimension Then
+                        Tak_Dimension = Tak_Dimension + 10
+                        ReDim Preserve Tak_ZielTyp(Tak_Dimension)
+                        ReDim Preserve Tak_Typ(Tak_Dimension)
+                        ReDim Preserve Tak_ZielNr(Tak_Dimension)
+                        ReDim Preserve Tak_ZielAdresse(Tak_Dimension)
+                        ReDim Preserve Tak_EEPKontaktZiel(Tak_Dimension)
+                        ReDim Preserve Tak_EEPKeyId(Tak_Dimension)
+                        ReDim Preserve Tak_KontaktAdresseTyp(Tak_Dimension)
+                        ReDim Preserve Tak_KontaktAdresse(Tak_Dimension)
+                        ReDim Preserve Tak_AdrInGleis(Tak_Dimension)
+                        ReDim Preserve Tak_Richtung(Tak_Dimension)
+                        ReDim Preserve Tak_Funktion(Tak_Dimension)
+                        ReDim Preserve Tak_AnfangOderEnde(Tak_Dimension)
+                        ReDim Preserve Tak_Verzoegerung(Tak_Dimension)
+                        ReDim Preserve Tak_Umkehr(Tak_Dimension)
+                        ReDim Preserve Tak_Filter(Tak_Dimension)
+                        ReDim Preserve Tak_Route(Tak_Dimension)
+                        ReDim Preserve Tak_Signal(Tak_Dimension)
+                        ReDim Preserve Tak_SigHalt(Tak_Dimension)
+                        ReDim Preserve Tak_SigFahrt(Tak_Dimension)
+                        ReDim Preserve Tak_BedSchaltNr(Tak_Dimension)
+                        ReDim Preserve Tak_BedValue(Tak_Dimension)
+                    End If
+                    Tak_ZielTyp(x) = Mid(sParmWert, 18, 1)
+                    Tak_Typ(x) = Mid(sParmWert, 28, 1)
+                    Tak_ZielNr(x) = Mid(sParmWert, 37, 5)
+                    Tak_ZielAdresse(x) = Mid(sParmWert, 51, 5)
+                    Tak_KontaktAdresseTyp(x) = Mid(sParmWert, 68, 1)
+                    Tak_KontaktAdresse(x) = Mid(sParmWert, 78, 5)
+                    Tak_AdrInGleis(x) = Mid(sParmWert, 92, 5)
+                    Tak_Richtung(x) = Mid(sParmWert, 104, 1)
+                    Tak_Funktion(x) = Mid(sParmWert, 112, 1)
+                    Tak_AnfangOderEnde(x) = Mid(sParmWert, 121, 1)
+                    Tak_Verzoegerung(x) = Mid(sParmWert, 128, 4)
+                    Tak_Umkehr(x) = (Mid(sParmWert, 140, 1) = "J")
+                    Tak_BedSchaltNr(x) = Mid(sParmWert, 154, 4)
+                    Tak_BedValue(x) = Mid(sParmWert, 168, 1)
+                    ' Only contact types S, Y and O carry the signal part.
+                    If Mid(sParmWert, 169, 9) = ",SigHalt=" Then
+                        Tak_SigHalt(x) = Mid(sParmWert, 178, 1)
+                        Tak_SigFahrt(x) = Mid(sParmWert, 189, 1)
+                        Tak_Signal(x) = Mid(sParmWert, 198)
+                    End If
+                    Tak_Index = x + 1
+                Case "SchAutos"
+                    Form7.SteuStreck_WSGleisNr(Form7.AdrSchaltAuto_X, Form7.AdrSchaltAuto_Y) = sParmWert
+                Case "TELLAVELPlan"
+                    ' Nr=nnnn,TELLAVELGleis=nnnnn,AdrInGl=nn.nn,SigNr=nnnn,SigName=name; Nr counts from 1
+                    Call P97_Naechster_TELLAVEL_Index()
+                    TELLAVEL_GleisNr(TELLAVEL_Index) = Mid(sParmWert, 23, 5)
+                    TELLAVEL_PosInGleis(TELLAVEL_Index) = Mid(sParmWert, 37, 5)
+                    TELLAVEL_SigNr(TELLAVEL_Index) = Mid(sParmWert, 49, 4)
+                    TELLAVEL_Name(TELLAVEL_Index) = Mid(sParmWert, 62)
+                Case "TELLAVELHoehe"
+                    TELLAVEL_Hoehe = sParmWert
+            End Select
+        Loop
+        Datei.Close()
 
     End Sub
 
@@ -81,26 +527,26 @@ Partial Public Class C1
                     ' template never changes length. A value wider than its field, such as a
                     ' signal number above 99999, is cut to the field width instead of shifting the
                     ' columns after it.
-                    Mid(w, 13, 3) = x.ToString("000")                               'Xkoordinate
-                    Mid(w, 19, 3) = y.ToString("000")                               'Ykoordinate
-                    Mid(w, 27, 2) = Edit_Symbol(x, y).ToString("00")                'Symbol
-                    Mid(w, 35, 1) = Edit_Ausrichtung(x, y).ToString("0")            'Ausrichtung 
-                    Mid(w, 42, 1) = Edit_Markiert(x, y).ToString("0")               'Markiert
-                    Mid(w, 50, 5) = Edit_SigNr(x, y).ToString("00000")              'Signalnummer
-                    Mid(w, 63, 3) = Edit_FehlerNr(x, y).ToString("000")             'FehlerNummer
-                    Mid(w, 77, 3) = Edit_AnzGleise(x, y).ToString("000")            'Anzahl der Gleise
-                    Mid(w, 91, 1) = Edit_Objekt(x, y)                               'EEP Objecttyp
-                    Mid(w, 103, 2) = Edit_PrxSymbol(x, y).ToString("00")            'PrRailXP Symbol
-                    Mid(w, 118, 1) = Edit_PrxAusricht(x, y).ToString("0")           'PrRailXP Ausrichtung
-                    Mid(w, 130, 11) = Edit_EEPSymbol(x, y, 0).ToString("00") & "," _
+                    Mid(w, 18, 3) = x.ToString("000")                               'Xkoordinate
+                    Mid(w, 24, 3) = y.ToString("000")                               'Ykoordinate
+                    Mid(w, 32, 2) = Edit_Symbol(x, y).ToString("00")                'Symbol
+                    Mid(w, 40, 1) = Edit_Ausrichtung(x, y).ToString("0")            'Ausrichtung 
+                    Mid(w, 47, 1) = Edit_Markiert(x, y).ToString("0")               'Markiert
+                    Mid(w, 55, 5) = Edit_SigNr(x, y).ToString("00000")              'Signalnummer
+                    Mid(w, 68, 3) = Edit_FehlerNr(x, y).ToString("000")             'FehlerNummer
+                    Mid(w, 82, 3) = Edit_AnzGleise(x, y).ToString("000")            'Anzahl der Gleise
+                    Mid(w, 96, 1) = Edit_Objekt(x, y)                               'EEP Objecttyp
+                    Mid(w, 108, 2) = Edit_PrxSymbol(x, y).ToString("00")            'PrRailXP Symbol
+                    Mid(w, 123, 1) = Edit_PrxAusricht(x, y).ToString("0")           'PrRailXP Ausrichtung
+                    Mid(w, 135, 11) = Edit_EEPSymbol(x, y, 0).ToString("00") & "," _
                                        & Edit_EEPSymbol(x, y, 1).ToString("00") & "," _
                                        & Edit_EEPSymbol(x, y, 2).ToString("00") & "," _
                                        & Edit_EEPSymbol(x, y, 3).ToString("00")     'EEP Symbol
-                    Mid(w, 154, 7) = Edit_EEPAusricht(x, y, 0).ToString("0") & "," _
+                    Mid(w, 159, 7) = Edit_EEPAusricht(x, y, 0).ToString("0") & "," _
                                       & Edit_EEPAusricht(x, y, 1).ToString("0") & "," _
                                       & Edit_EEPAusricht(x, y, 2).ToString("0") & "," _
                                       & Edit_EEPAusricht(x, y, 3).ToString("0")     'EEP Ausrichtung
-                    Mid(w, 171, 1) = Edit_SigRicht(x, y)                            'Signalrichtung                       
+                    Mid(w, 176, 1) = Edit_SigRicht(x, y)                            'Signalrichtung                       
                     SW.WriteLine(w)
                 End If
             Next
@@ -336,9 +782,9 @@ Partial Public Class C1
         '* Startzielgleise
         '********************************************************************
         a = "StaZiGleis=X=nnn,Y=nnn,Richtung=W"
-        ' Entries are written up to the first X of 255, the end marker. The bound DiPla_Index is
-        ' inclusive here, while the plan loop below stops at DiPla_Index - 1.
-        For x = 0 To DiPla_Index
+        ' Entries are written up to the first X of 255, the end marker, at most the StaZi_Ind
+        ' entries filled; an empty table writes no line.
+        For x = 0 To StaZi_Ind - 1
             If StaZi_Gleis_X(x) = 255 Then Exit For
             ' The template is reset on every pass; otherwise the padded line of the previous entry
             ' would carry its signal text into this one.
@@ -526,7 +972,6 @@ Partial Public Class C1
                         SW1.WriteLine(a)
                     End If
                 Next
-                If y = 0 Then
                     For DiPla_Ind = 0 To DiPla_DimGemKnoten
                         If Not DiPla_GemKnotenKonflikte(x, DiPla_Ind) = Nothing Then
                             Mid(g, 10, 3) = DiPla_Ind.ToString("000")
@@ -535,7 +980,6 @@ Partial Public Class C1
                             SW1.WriteLine(a)
                         End If
                     Next
-                End If
                 For DiPla_Ind = 0 To DiPla_DimKnoWeg1
                     If Not DiPla_KonfliktKnoWeg1(x, DiPla_Ind) = Nothing Then
                         Mid(h, 10, 3) = DiPla_Ind.ToString("000")
@@ -560,7 +1004,6 @@ Partial Public Class C1
                         SW1.WriteLine(a)
                     End If
                 Next
-                If y = 0 Then
                     For DiPla_Ind = 0 To DiPla_DimGemWeichen
                         If Not DiPla_GemWeichenKonflikte(x, DiPla_Ind) = Nothing Then
                             Mid(k, 10, 3) = DiPla_Ind.ToString("000")
@@ -569,7 +1012,6 @@ Partial Public Class C1
                             SW1.WriteLine(a)
                         End If
                     Next
-                End If
                 For DiPla_Ind = 0 To DiPla_DimWeichWeg1
                     If Not DiPla_KonfliktWeichWeg1(x, DiPla_Ind) = Nothing Then
                         Mid(l, 10, 3) = DiPla_Ind.ToString("000")
@@ -667,13 +1109,13 @@ Partial Public Class C1
         For x = 1 To TELLAVEL_Index
             ' Clears the tail of a previous, longer name, because the Mid below writes only as
             ' many characters as the new name has.
-            Mid(a, 66, 45) = "                                             "
-            Mid(a, 12, 4) = x.ToString("0000")
-            Mid(a, 26, 5) = TELLAVEL_GleisNr(x).ToString("00000")
-            Mid(a, 40, 5) = TELLAVEL_PosInGleis(x).ToString("00.00")
-            Mid(a, 52, 4) = TELLAVEL_SigNr(x).ToString("0000")
-            ' The name starts at column 65, right after "SigName=".
-            Mid(a, 65, Len(Trim(TELLAVEL_Name(x)))) = TELLAVEL_Name(x)
+            Mid(a, 75, 45) = "                                             "
+            Mid(a, 17, 4) = x.ToString("0000")
+            Mid(a, 36, 5) = TELLAVEL_GleisNr(x).ToString("00000")
+            Mid(a, 50, 5) = TELLAVEL_PosInGleis(x).ToString("00.00")
+            Mid(a, 62, 4) = TELLAVEL_SigNr(x).ToString("0000")
+            ' The name starts at column 75, right after "SigName=".
+            Mid(a, 75, Len(Trim(TELLAVEL_Name(x)))) = TELLAVEL_Name(x)
             SW1.WriteLine(a)
         Next
 
@@ -682,10 +1124,10 @@ Partial Public Class C1
         '********************************************************************
 
         Mid(a, 1, 99) = "                                                                                                  "
-        ' "TELLAVELHoehe=" plus five digits fills exactly 14 characters. A height of 100000 needs 15,
+        ' "TELLAVELHoehe=" plus five digits fills exactly 19 characters. A height of 100000 needs 20,
         ' and Mid drops the last digit. The rest of a stays blank, so the line ends in trailing
         ' spaces.
-        Mid(a, 1, 14) = "TELLAVELHoehe=" & TELLAVEL_Hoehe.ToString("00000")
+        Mid(a, 1, 19) = "TELLAVELHoehe=" & TELLAVEL_Hoehe.ToString("00000")
         SW1.WriteLine(a)
         ' This flag is reset only after every .prx line has been written.
         KzVeraendert = False

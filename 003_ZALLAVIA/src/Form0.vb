@@ -142,7 +142,7 @@ Public Class Form0
     Private Sub PictureBox5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox5.Click
         Pgm_Funktion = "U"
         P10_EditFunktion()
-        If KzAbbruch Or KzFehler Then  'Abbruch durch den Anwender oder Fehlersituation
+        If KzFehler Then  'Fehlersituation
             P99_ProgrammEnde()
         End If
     End Sub
@@ -173,7 +173,7 @@ Public Class Form0
     Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
         Pgm_Funktion = "U"  ' TELLAVEL Speichern unter
         P10_EditFunktion()
-        If KzAbbruch Or KzFehler Then  'Abbruch durch den Anwender oder Fehlersituation
+        If KzFehler Then  'Fehlersituation
             P99_ProgrammEnde()
         End If
     End Sub
@@ -352,6 +352,8 @@ Public Class Form0
         Dim xps As Byte
         Dim cPro As Char
 
+        KzAbbruch = False
+        RC = 0
         Select Case Pgm_Funktion
             Case "L"   '- Einlesen "TELLAVEL laden"
                 Call P12_TELLAVELPlanTabelleEinlesen("L")
@@ -535,13 +537,14 @@ Public Class Form0
 
                 iLenTELLAVELParm = Len(Trim(TELLAVELFile))
                 ' Builds TELLAVEL_Anlage from the chosen path. Characters are collected, each backslash
-                ' clears what was collected so far, and the loop stops at the first ".tellavel".
+                ' (or the system's own separator) clears what was collected so far, and the loop stops
+                ' at the first ".tellavel".
                 ' Example: "C:\PlanEx\Anlagen_ZALLAVIA\Bahnhof.tellavel" leaves "Bahnhof".
                 For X_P = 1 To Len(TELLAVELFile)
-                    If Mid(TELLAVELFile, X_P, 4) = ".tellavel" Then
+                    If Mid(TELLAVELFile, X_P, 9) = ".tellavel" Then
                         Exit For
                     Else
-                        If Mid(TELLAVELFile, X_P, 1) = "\" Then
+                        If Mid(TELLAVELFile, X_P, 1) = "\" Or Mid(TELLAVELFile, X_P, 1) = IO.Path.DirectorySeparatorChar Then
                             TELLAVEL_Anlage = Nothing
                         Else
                             TELLAVEL_Anlage = TELLAVEL_Anlage & Mid(TELLAVELFile, X_P, 1)

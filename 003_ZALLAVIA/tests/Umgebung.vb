@@ -58,7 +58,8 @@ Public Module Umgebung
     ''' <summary>
     ''' Runs Aktion and answers the modal dialogs it opens: each message (Form9) with the next of Texte,
     ''' the text of the button to press ("X" closes it with the window's close box; none left: the first
-    ''' button), every other dialog by closing it.
+    ''' button), a file dialog with the next of Texte as the file name to choose ("X" cancels), every
+    ''' other dialog by closing it.
     ''' </summary>
     Public Sub Antworten(ByVal Aktion As Action, ByVal ParamArray Texte() As String)
         Dim Uhr As New Timer
@@ -88,9 +89,12 @@ Public Module Umgebung
         CType(Fenster.Controls(Name), Button).PerformClick()
     End Sub
 
+    Private Const Privat As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
     Private Sub Beantworten(ByVal sender As Object, ByVal e As EventArgs)
         Dim Texte As String
         Dim Antwort As String
+        Dim Dialog As Object
 
         For Each Fenster As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If Fenster.Modal AndAlso Fenster.Visible Then
@@ -106,6 +110,16 @@ Public Module Umgebung
                         Fenster.Close()
                     Else
                         Fenster.Controls.Cast(Of Control)().OfType(Of Button)().Where(Function(b) b.Visible AndAlso (Antwort Is Nothing OrElse b.Text = Antwort)).OrderBy(Function(b) b.Name).First().PerformClick()
+                    End If
+                ElseIf Fenster.GetType().Name = "DialogForm" AndAlso Antwortliste.Count <> 0 Then
+                    ' Mono's file dialog: its owner is the OpenFileDialog or SaveFileDialog.
+                    Antwort = Antwortliste.Dequeue()
+                    Dialog = Fenster.GetType().GetField("owner", Privat).GetValue(Fenster)
+                    If Antwort = "X" Then
+                        Fenster.Close()
+                    Else
+                        CType(GetType(FileDialog).GetField("fileNameComboBox", Privat).GetValue(Dialog), ComboBox).Text = Antwort
+                        CType(GetType(FileDialog).GetField("openSaveButton", Privat).GetValue(Dialog), Button).PerformClick()
                     End If
                 Else
                     Fenster.Close()

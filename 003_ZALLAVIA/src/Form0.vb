@@ -94,10 +94,12 @@ Public Class Form0
     End Sub
 
 
-    Private Sub Form0_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub Form0_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If KzEnde Then ' Programm geordnet zu Ende gehen
         Else ' Programmabbruch
             P99_ProgrammEnde()
+            ' P99_ProgrammEnde closes the form itself when the program ends; with "Nein" it stays open.
+            e.Cancel = True
         End If
     End Sub
 
@@ -140,7 +142,7 @@ Public Class Form0
     Private Sub PictureBox5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox5.Click
         Pgm_Funktion = "U"
         P10_EditFunktion()
-        If KzAbbruch Or KzFehler Then  'Abbruch durch den Anwender oder Fehlersituation
+        If KzFehler Then  'Fehlersituation
             P99_ProgrammEnde()
         End If
     End Sub
@@ -171,7 +173,7 @@ Public Class Form0
     Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
         Pgm_Funktion = "U"  ' TELLAVEL Speichern unter
         P10_EditFunktion()
-        If KzAbbruch Or KzFehler Then  'Abbruch durch den Anwender oder Fehlersituation
+        If KzFehler Then  'Fehlersituation
             P99_ProgrammEnde()
         End If
     End Sub
@@ -186,10 +188,11 @@ Public Class Form0
 
 
     Private Sub HandbuchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HandbuchToolStripMenuItem.Click
-        ' Only the reader's file is checked. The manual path is passed to it as the argument.
+        ' Only the reader's file is checked. The manual path is passed to it as the argument, in
+        ' quotes and with the system's own separator.
         If IO.File.Exists(Pfad_PDF) Then
             'Es existiert ein Reader.
-            Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx_GBSE10.pdf")
+            Process.Start(Pfad_PDF, """" & SystemPfad(Pfad_PlanEx & "PlanEx_GBSE10.pdf") & """")
 
         Else   'File nicht vorhanden - Fehlermeldung generieren
             P93_TextHandbuchReaderFehlt()
@@ -350,6 +353,8 @@ Public Class Form0
         Dim xps As Byte
         Dim cPro As Char
 
+        KzAbbruch = False
+        RC = 0
         Select Case Pgm_Funktion
             Case "L"   '- Einlesen "TELLAVEL laden"
                 Call P12_TELLAVELPlanTabelleEinlesen("L")
@@ -533,13 +538,14 @@ Public Class Form0
 
                 iLenTELLAVELParm = Len(Trim(TELLAVELFile))
                 ' Builds TELLAVEL_Anlage from the chosen path. Characters are collected, each backslash
-                ' clears what was collected so far, and the loop stops at the first ".tellavel".
+                ' (or the system's own separator) clears what was collected so far, and the loop stops
+                ' at the first ".tellavel".
                 ' Example: "C:\PlanEx\Anlagen_ZALLAVIA\Bahnhof.tellavel" leaves "Bahnhof".
                 For X_P = 1 To Len(TELLAVELFile)
-                    If Mid(TELLAVELFile, X_P, 4) = ".tellavel" Then
+                    If Mid(TELLAVELFile, X_P, 9) = ".tellavel" Then
                         Exit For
                     Else
-                        If Mid(TELLAVELFile, X_P, 1) = "\" Then
+                        If Mid(TELLAVELFile, X_P, 1) = "\" Or Mid(TELLAVELFile, X_P, 1) = IO.Path.DirectorySeparatorChar Then
                             TELLAVEL_Anlage = Nothing
                         Else
                             TELLAVEL_Anlage = TELLAVEL_Anlage & Mid(TELLAVELFile, X_P, 1)
@@ -666,7 +672,7 @@ Public Class Form0
             End If
         End If
 
-        ' Set before Close so that the FormClosed handler raised by Close does not run this
+        ' Set before Close so that the FormClosing handler raised by Close does not run this
         ' procedure again.
         KzEnde = True
 

@@ -464,7 +464,7 @@ Public Class Form0
                 Edit_SigRicht(xsp, ysp) = "O"
                 ysg = 0
                 Do While ysg <= 3
-                    Edit_GleisNr(xsp, ysp, ysg) = 0
+                    Edit_GleisNr(xsp, ysp, ysg) = 255
                     Edit_EEPSymbol(xsp, ysp, ysg) = 0
                     Edit_EEPAusricht(xsp, ysp, ysg) = 0
                     ysg += 1

@@ -114,8 +114,8 @@ Public Class PlanDateiTests
             Umgebung.Antworten(Sub() Umgebung.Klicken(Haupt, "ToolStripMenuItem4"), "Plan.tellavel")
             Assert.Equal(1, Editor)
             Assert.Equal("Plan", C1.TELLAVEL_Anlage)
-            ' The grid of the .tellavel
-            Assert.Equal({3, 42, 10, 7, 4, 1, 2}, {CInt(C1.Edit_Symbol(4, 7)), CInt(C1.Edit_SigNr(4, 7)), CInt(C1.Edit_Symbol(5, 7)),
+            ' The grid of the .tellavel; the editor sets FehlerNr anew (0: the cell has tracks)
+            Assert.Equal({3, 42, 10, 0, 4, 1, 2}, {CInt(C1.Edit_Symbol(4, 7)), CInt(C1.Edit_SigNr(4, 7)), CInt(C1.Edit_Symbol(5, 7)),
                 CInt(C1.Edit_FehlerNr(5, 7)), CInt(C1.Edit_EEPSymbol(5, 7, 1)), CInt(C1.Edit_EEPAusricht(5, 7, 3)), C1.Edit_GleisNr(5, 7, 1)})
             ' The tables of the .prx: tracks, start and target tracks, plans, references, contacts, TELLAVEL plan
             Assert.Equal({10, 2, 17, -100, 3}, {C1.EEP_Dim, C1.EEP_Ind, C1.EEP_GleisId(1), C1.EEPAnl_LOX, C1.EEP_Z(1)})

@@ -39,11 +39,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        ' PlanEx-Anlage auswählen mit dem in Form0 eingerichteten Dialog
-        Form0.OpenFileDialog2.FileName = EEPAnl_Name & ".prx"
-        If Form0.OpenFileDialog2.ShowDialog() = DialogResult.OK Then
-            TextBox2.Text = Form0.OpenFileDialog2.FileName
-        End If
+        ' PlanEx-Anlage auswählen mit dem in Form0 eingerichteten Dialog. Form0's OnLoad sets it up
+        ' before the paths are known, so the folder is set here.
+        With Form0.OpenFileDialog2
+            .FileName = EEPAnl_Name & ".prx"
+            .InitialDirectory = Pfad_PlanEx & "Anlagen_310"
+            If .ShowDialog() = DialogResult.OK Then
+                TextBox2.Text = .FileName
+            End If
+        End With
     End Sub
 
     Private Sub P99_FormSchliessen()

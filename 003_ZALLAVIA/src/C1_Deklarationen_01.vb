@@ -215,9 +215,7 @@ Partial Public Class C1
             ' after such a gap keep the ReDim defaults (0, False and an empty Char), not the 255
             ' and "X" markers.
             If DiPla_StartGleis(Weg) = 255 Then Exit Do
-            ' Filling starts at DiPla_Index, not at the old bound. So entries between DiPla_Index
-            ' and the old bound are reset to 255 and "X" as well.
-            For I = DiPla_Index To DiPla_DimWeg
+            For I = A + 1 To DiPla_DimWeg
                 DiPla_Weg_X(Weg, I) = 255
                 DiPla_Weg_Y(Weg, I) = 255
                 DiPla_Weg_N(Weg, I) = False

@@ -187,18 +187,6 @@ Partial Public Class Form7
 			Next
 		Next
 		
-		' Every slot gets a signature 60 above the previous one. Signr is not reset here, so
-		' numbering continues from earlier calls. The array grows by 100 whenever the index
-		' reaches its last slot.
-		For Index1 = 1 To TELLAVEL_AnzGesSymb - 1
-			If Index1 = Dim_LfdSigNrTELLAVEL - 1 Then
-				Dim_LfdSigNrTELLAVEL = Dim_LfdSigNrTELLAVEL + 100
-				ReDim Preserve LfdSigNrTELLAVEL(Dim_LfdSigNrTELLAVEL)
-			End If
-			LfdSigNrTELLAVEL(Index1) = Signr
-			Signr = Signr + 60
-		Next Index1
-		
 		' Width = 400 + 200 per layout column + 1000, e.g. 10 columns give 3400.
 		Rahmen_Breite = 400
 		For x = xl To xh
@@ -243,6 +231,18 @@ Partial Public Class Form7
 		' The +1 is the closing track written after the row loop with r=9. It gets no slot in the
 		' row grid.
 		AnzGleise = (TELLAVEL_AnzZeilen * TELLAVEL_AnzGleiseProTELLAVELZeile) + 1
+		
+		' Every track gets a signature 60 above the previous one. Signr is not reset here, so
+		' numbering continues from earlier calls. The array grows by 100 whenever the index
+		' reaches its last slot.
+		For Index1 = 1 To AnzGleise
+			If Index1 = Dim_LfdSigNrTELLAVEL - 1 Then
+				Dim_LfdSigNrTELLAVEL = Dim_LfdSigNrTELLAVEL + 100
+				ReDim Preserve LfdSigNrTELLAVEL(Dim_LfdSigNrTELLAVEL)
+			End If
+			LfdSigNrTELLAVEL(Index1) = Signr
+			Signr = Signr + 60
+		Next Index1
 		
 		' BlockWriter is declared as Object, so each Write is late-bound and picks its overload
 		' from the runtime type of the value. Changing the type of Rahmen_Breite, Rahmen_Hoehe,
@@ -300,7 +300,7 @@ Partial Public Class Form7
 		s = 3
 		r = 9
 		Adr_Hoehe = Adr_Hoehe - 100
-		P66_GleisParameter(BlockBinary, 800, Adr_Hoehe, AnzGleise, s, r, x, y, 1, TELLAVEL_AnzGleiseProTELLAVELZeile, 1, yh)
+		P66_GleisParameter(BlockBinary, 800, Adr_Hoehe, LfdIdNr, s, r, x, y, 1, TELLAVEL_AnzGleiseProTELLAVELZeile, 1, yh)
 		
 		BlockBinary.Flush()
 		BlockBinary.Close()
@@ -394,7 +394,7 @@ Partial Public Class Form7
 							
 						Case 0
 							VerbAnf_ID = LfdIdNr - 1
-							VerbAnf_Sig = LfdSigNrTELLAVEL(VerbAnf_ID - 1)
+							VerbAnf_Sig = LfdSigNrTELLAVEL(VerbAnf_ID)
 							ErstFolge1 = 2
 							VerbEnd_ID = 0
 							VerbEnd_Sig = 0
@@ -407,9 +407,9 @@ Partial Public Class Form7
 					
 					Case 2
 						VerbAnf_ID = LfdIdNr - 1
-						VerbAnf_Sig = LfdSigNrTELLAVEL(VerbAnf_ID - 1)
+						VerbAnf_Sig = LfdSigNrTELLAVEL(VerbAnf_ID)
 						VerbEnd_ID = LfdIdNr + 1
-						VerbEnd_Sig = LfdSigNrTELLAVEL(VerbEnd_ID + 1)
+						VerbEnd_Sig = LfdSigNrTELLAVEL(VerbEnd_ID)
 						ErstFolge1 = 1
 						ErstFolge2 = 1
 						
@@ -421,16 +421,16 @@ Partial Public Class Form7
 							
 						End If
 						VerbEnd_ID = LfdIdNr + 1
-						VerbEnd_Sig = LfdSigNrTELLAVEL(VerbEnd_ID + 1)
+						VerbEnd_Sig = LfdSigNrTELLAVEL(VerbEnd_ID)
 						ErstFolge1 = 2
 						ErstFolge2 = 1
 						
 					Case Else
 						VerbAnf_ID = LfdIdNr - 1
-						VerbAnf_Sig = LfdSigNrTELLAVEL(VerbAnf_ID - 1)
+						VerbAnf_Sig = LfdSigNrTELLAVEL(VerbAnf_ID)
 						
 						VerbEnd_ID = LfdIdNr + 1
-						VerbEnd_Sig = LfdSigNrTELLAVEL(VerbEnd_ID + 1)
+						VerbEnd_Sig = LfdSigNrTELLAVEL(VerbEnd_ID)
 						ErstFolge1 = 2
 						ErstFolge2 = 1
 				End Select

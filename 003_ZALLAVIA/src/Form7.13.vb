@@ -142,7 +142,7 @@ TELLAVELGefunden:
 			TELLAVEL_WeiStra_Richt(i) = " "c
 			TELLAVEL_WeiStra_ErstStep(i) = 0
 			TELLAVEL_WeiStra_AnmWeich_X(i) = 0
-			TELLAVEL_WeiStra_AnmWeich_X(i) = 0
+			TELLAVEL_WeiStra_AnmWeich_Y(i) = 0
 		Next i
 		
 		For j = 0 To StaZi_Ind - 1
@@ -277,11 +277,10 @@ GleisXY:
 					Weg_y_Richtung = "N"c    ' wenn GL_Y > TELLAVEL_y Weg_y_Richtung = N
 				End If
 				
-				ErgVektor_y = StrX
-				
 				' From here on, StrY carries the grid X (column) and StrX the grid Y (row).
 				StrY = StaZi_Gleis_X(TELLAVEL_WeiStra_Start(StrW))
 				StrX = StaZi_Gleis_Y(TELLAVEL_WeiStra_Start(StrW))
+				ErgVektor_y = StrX
 				StrY = StrY + Dist_x
 				StrX = StrX + Nachbar_x
 				
@@ -376,7 +375,7 @@ WegXY:
 								Fehl_Art = "H"c
 								Fehl_Code = "H-G07-P6806"
 								Fehl_Inserts(0) = "X:" & GL_X.ToString & "/Y:" & GL_Y.ToString
-								Fehl_Inserts(0) = "X:" & TELLAVEL_x.ToString & "/Y:" & TELLAVEL_y.ToString
+								Fehl_Inserts(1) = "X:" & TELLAVEL_x.ToString & "/Y:" & TELLAVEL_y.ToString
 								P99_FehlerBehandlung()
 								GoTo NächsteWeiStra
 							Else

@@ -460,7 +460,7 @@ Partial Public Class Form7
 		Dim Lfd As Short
 		
 		'Reset
-		For Lfd = 1 To TELLAVEL_Index - 1 Step 1
+		For Lfd = 1 To TELLAVEL_Index Step 1
 			If (TELLAVEL_Typ(Lfd) <> "Sym") And (TELLAVEL_Typ(Lfd) <> "Ein") Then
 				
 				SigLfdNr = TELLAVEL_SigNr(Lfd)

@@ -416,8 +416,7 @@ Partial Public Class Form7
 				P71_KontaktEinfuegen()
 			End If
 			
-			If Symbol = 8 Or Symbol = 11 Then
-				If TELLAVEL_WeiStep_V(ind) = "P" Or Symbol = 9 Or Symbol = 10 Then
+			If TELLAVEL_WeiStep_V(ind) = "P" Or Symbol = 9 Or Symbol = 10 Then
 					Kon_ZielTyp = "G"
 					Kon_Typ = "W"
 					P78_WchGleisNrErmitteln("P", TELLAVEL_WeiStep_X(ind), TELLAVEL_WeiStep_Y(ind), Symbol, Ausrichtung, TELLAVEL_WeiStep_R(ind), WegCode_a, TELLAVEL_WeiStep_W(ind), WeicheNr, GleisNr, Funktion)
@@ -432,7 +431,6 @@ Partial Public Class Form7
 						P7010G_KonBauenUndEinfuegen_TypW(Funktion)
 					End If
 					P72_WeichenFahrSchemaVerwalten(0, WeiLfdNr, Symbol, Ausrichtung, TELLAVEL_WeiStep_R(ind), TELLAVEL_WeiStep_W(ind))
-				End If
 			End If
 		Next ind
 		If C1.KzFehler Then Exit Sub

@@ -14,7 +14,7 @@ Partial Public Class Form7
         Dim neuEEP_Plx_RK As Byte
         Dim Leer As String
         Dim StartRichtung As Byte
-        Dim neuArbGleisNr As Byte
+        Dim neuArbGleisNr As Integer
         Dim neuEEP_Plx_RiKo As Char
         Dim neuEEP_Plx_RKKo As Char
         Dim neuTELLAVELGleisInd As Short
@@ -43,7 +43,7 @@ Partial Public Class Form7
                         Ausrichtung = C1.GlAnl_Ausrichtung(X, Y)
                         'Auf einem freien Gleis einen Kontakt anlegen!
                         C1.GlAnl_TELLAVEL_FreiKo(X, Y) = 1
-                        neuArbGleisNr = CByte(C1.Edit_GleisNr(X, Y, 0))
+                        neuArbGleisNr = C1.Edit_GleisNr(X, Y, 0)
 
                         ' Leer holds one 5-character block per symbol 0 to 14: direction digit,
                         ' direction code, second-track digit, second-track code, space. Symbol 9

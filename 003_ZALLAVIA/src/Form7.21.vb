@@ -373,9 +373,7 @@ L74_SignalAdrEEP:
                         End Select
                     Case 3   'einfaches Gleis, Prellbock, Gleisende, Weichenentkoppler
                         KopfgleisVersatz = 0
-                        ' Under "O" the buffer case reads GleisAusrPlus, while under "W" it reads
-                        ' the parameter Ausrichtung.
-                        Select Case GleisAusrPlus
+                        Select Case Ausrichtung
                             Case 0
                                 Richtung = 0 : KzAnfEnde = "E"
                             Case 1

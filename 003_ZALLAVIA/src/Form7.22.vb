@@ -764,7 +764,7 @@ Partial Public Class Form7
         Select Case NrKreis
             Case "S"
 
-                If SigSchaltPrio_Nr > 9998 Then
+                If SteuerGleisZielNr > 9998 Then
 
                     ' Fehlerbehandlung.
 

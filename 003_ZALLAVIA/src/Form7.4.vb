@@ -384,12 +384,11 @@ Partial Public Class Form7
 
         xWeg = 0                                                        'Wegeindex 0
 
-        StrY_Alt = StrY
-
         ' DiPla_StartGleis holds the start signal index, so the search begins one step past the
         ' start signal's track.
         StrX = StaZi_Gleis_X(DiPla_StartGleis(Dix))           'Koordinaten des Startgleises = StartPunkt
         StrY = StaZi_Gleis_Y(DiPla_StartGleis(Dix))
+        StrY_Alt = StrY
 
         StrX = StrX + StrStepX                                      ' StartPunkt + 1 Schritt (Achtung StrStep kann neg. sein)
         StrY = StrY + StrStepY                                      ' StartPunkt + 1 Schritt (Achtung StrStep kann neg. sein)

@@ -6,6 +6,42 @@ Partial Public Class Form7
 
     Private Sub P21_KnotenImGleisfeldFeststellen()
 
+        ' Ziel: Knoten der Gleisfelder festlegen.
+        ' KnotenDef1 nennt je Symbol und Ausrichtung ("092") die Ecken des Feldes mit Knoten:
+        ' A oben links, B oben rechts, C unten links, D unten rechts. Ein Knoten ist ein Eckpunkt
+        ' und hat eine laufende Nummer, die jedes Feld an dieser Ecke in seinem Platz führt.
+        ' GlAnl_Knoten: vier Plätze A-D zu 3 Stellen, "---" = kein Knoten an dieser Ecke.
+
+        Dim Spalte, Zeile As Short
+        Dim x, j As Byte
+        Dim s As String
+        Dim KnotenNr As Short = 0
+        Dim EckNr(101, 101) As Short
+
+        For Zeile = Gly_Low To Gly_High
+            For Spalte = Glx_Low To Glx_High
+                s = "------------"
+                If GlAnl_GleisSymbol(Spalte, Zeile) <> 255 Then
+                    For x = 0 To 30
+                        If Kno_Q(x) = GlAnl_GleisSymbol(Spalte, Zeile).ToString("00") & GlAnl_Ausrichtung(Spalte, Zeile).ToString("0") Then
+                            For j = 0 To 3
+                                If InStr(Kno_Z(x), Chr(65 + j)) > 0 Then
+                                    ' Die Ecke j liegt am Punkt (Spalte + j Mod 2, Zeile + j \ 2).
+                                    If EckNr(Spalte + j Mod 2, Zeile + j \ 2) = 0 Then
+                                        KnotenNr = KnotenNr + 1
+                                        EckNr(Spalte + j Mod 2, Zeile + j \ 2) = KnotenNr
+                                    End If
+                                    Mid(s, 1 + j * 3, 3) = EckNr(Spalte + j Mod 2, Zeile + j \ 2).ToString("000")
+                                End If
+                            Next j
+                            Exit For
+                        End If
+                    Next x
+                End If
+                GlAnl_Knoten(Spalte, Zeile) = s
+            Next Spalte
+        Next Zeile
+
     End Sub
 
     '*********************************************************************

@@ -645,7 +645,7 @@ kein_Weichen:
             SteuStreck_Symbol(StX + 2, StY) = 0
             SteuStreck_Ausrichtung(StX + 2, StY) = 0
             SteuStreck_Symbol(StX + 1, StY + 1) = 1
-            SteuStreck_Ausrichtung(StX + 1 + 2, StY + 1) = 0
+            SteuStreck_Ausrichtung(StX + 1, StY + 1) = 0
             Ein_GAMS_GARE_X = StX + 1
             Ein_GAMS_GARE_Y = StY + 1
             '**************************************************

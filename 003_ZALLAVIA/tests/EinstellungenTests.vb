@@ -39,9 +39,9 @@ Public Class EinstellungenTests
     Public Sub WeichenDef_Spalten_in_die_WeichenTab_Kommentare_ausgelassen()
         Dim Haupt As Form0 = Umgebung.Starten()
         Haupt.Dispose()
-        ' File line "090 0 01 00A 01F   GA       1A0  2B1" below its comment line.
-        Assert.Equal(1S, C1.WeichenTab_Ind)
-        Assert.Equal("09000100A01F" & "1A0  2B1".PadRight(29) & "GA ".PadRight(15), C1.WeichenTab(0))
+        ' File line "040 O MM 001 001   WF       0E0G 0E0G ..." below its comment line.
+        Assert.Equal(3S, C1.WeichenTab_Ind)
+        Assert.Equal("040OMM001001" & "0E0G 0E0G 0E0G 0E0G 0E0G 0E0G" & "WF ".PadRight(15), C1.WeichenTab(0))
     End Sub
 
     <Fact>

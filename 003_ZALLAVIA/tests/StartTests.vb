@@ -16,7 +16,7 @@ Public Class StartTests
             Assert.Equal("Beispiel", C1.EEPAnl_Name)
             Assert.Equal("Beispiel", C1.TELLAVEL_Anlage)
             Assert.Equal(1000.0!, C1.TELLAVEL_Hoehe)
-            Assert.Equal("TELLAVEL\Gerade.bmp", C1.TELLAVELSym_Name(19, 0))
+            Assert.Equal("TELLAVEL\TELLAVEL_EinAus.bmp", C1.TELLAVELSym_Name(19, 0))
             Assert.NotNull(C1.TELLAVEL_Bild(3, 15, 4))
             Assert.NotNull(C1.GlSym_Steu(12, 1))
             Assert.NotNull(C1.DrSym_Bild(15, 3))

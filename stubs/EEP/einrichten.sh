@@ -12,8 +12,8 @@ cp -r "$here/Resourcen" "$dir/Resourcen"
 if [ -d "$root/003_ZALLAVIA/data" ]; then
   mkdir -p "$dir/Resourcen/ZALLAVIA"
   cp -r "$root/003_ZALLAVIA/data/." "$dir/Resourcen/ZALLAVIA/"
-  # the folders ZALLAVIA writes into: its temporary files and the TELLAVEL blocks in EEP's block folder
-  mkdir -p "$dir/Resourcen/ZALLAVIA/TempFile" "$dir/Resourcen/Blocks/Track_objects_control/TELLAVEL"
+  # the folders ZALLAVIA writes into: its temporary files, its plans and the TELLAVEL blocks in EEP's block folder
+  mkdir -p "$dir/Resourcen/ZALLAVIA/TempFile" "$dir/Resourcen/ZALLAVIA/Anlagen_ZALLAVIA" "$dir/Resourcen/Blocks/Track_objects_control/TELLAVEL"
 fi
 key="$dir/registry/LocalMachine/software/trend/eep 10.00/eexp"
 mkdir -p "$key"

@@ -247,6 +247,8 @@ Partial Public Class Form7
 		' Pass 1 covers cells with track symbol 12 whose placed symbol is not 3.
 		For Xpx = C1.Glx_Low To C1.Glx_High
 			For Ypx = C1.Gly_Low To C1.Gly_High
+				' 255 = kein Gleis in diesem Feld (P10), also kein Eintrag in der Gleistabelle.
+				If C1.GlAnl_GleisNummerInd(Xpx, Ypx) = 255 Then Continue For
 				Symbol = C1.EEP_Plx_Symbol(C1.GlAnl_GleisNummerInd(Xpx, Ypx))
 				Ausrichtung = C1.EEP_Plx_Ausrichtung(C1.GlAnl_GleisNummerInd(Xpx, Ypx))
 				If Not (Symbol = 3) Then
@@ -307,6 +309,7 @@ Partial Public Class Form7
 		' Pass 2 covers symbol-3 cells marked as destinations.
 		For Xpx = C1.Glx_Low To C1.Glx_High
 			For Ypx = C1.Gly_Low To C1.Gly_High
+				If C1.GlAnl_GleisNummerInd(Xpx, Ypx) = 255 Then Continue For
 				Symbol = C1.EEP_Plx_Symbol(C1.GlAnl_GleisNummerInd(Xpx, Ypx))
 				Ausrichtung = C1.EEP_Plx_Ausrichtung(C1.GlAnl_GleisNummerInd(Xpx, Ypx))
 				If ((Symbol = 3 And C1.GlAnl_Ziel(Xpx, Ypx))) Then
@@ -358,6 +361,7 @@ Partial Public Class Form7
 		For Xpx = C1.Glx_Low To C1.Glx_High
 			For Ypx = C1.Gly_Low To C1.Gly_High
 
+				If C1.GlAnl_GleisNummerInd(Xpx, Ypx) = 255 Then Continue For
 				Symbol = C1.EEP_Plx_Symbol(C1.GlAnl_GleisNummerInd(Xpx, Ypx))
 				Ausrichtung = C1.EEP_Plx_Ausrichtung(C1.GlAnl_GleisNummerInd(Xpx, Ypx))
 				If ((Symbol = 3 And Not (C1.GlAnl_StartZiel(Xpx, Ypx) = 255))) Then

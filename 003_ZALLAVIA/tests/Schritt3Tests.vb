@@ -23,11 +23,11 @@ Public Class Schritt3Tests
                 C1.Edit_Symbol(x, y) = 255 : C1.Edit_PrxSymbol(x, y) = 255 : C1.Edit_GleisNr(x, y, 0) = 255
             Next
         Next
-        ' The loader sizes the track table by its capacity (GleisDim), beyond the tracks it holds.
+        ' As the layout loader does: ReDim EEP_*(EEP_Dim) for a table of EEP_Dim tracks.
+        C1.EEP_Dim = Zellen.GetLength(0) : C1.EEP_Ind = C1.EEP_Dim
         For Each f As FieldInfo In GetType(C1).GetFields(BindingFlags.Public Or BindingFlags.Static)
-            If f.Name.StartsWith("EEP_") AndAlso f.FieldType.IsArray Then f.SetValue(Nothing, Array.CreateInstance(f.FieldType.GetElementType, 256))
+            If f.Name.StartsWith("EEP_") AndAlso f.FieldType.IsArray Then f.SetValue(Nothing, Array.CreateInstance(f.FieldType.GetElementType, C1.EEP_Dim + 1))
         Next
-        C1.EEP_Dim = 255 : C1.EEP_Ind = Zellen.GetLength(0)
         For i = 0 To Zellen.GetLength(0) - 1
             x = Zellen(i, 0) : y = Zellen(i, 1)
             C1.Edit_Symbol(x, y) = Zellen(i, 2) : C1.Edit_PrxSymbol(x, y) = Zellen(i, 2)

@@ -117,7 +117,7 @@ Public Class Schritt3Tests
             Assert.Equal("BLK;", New String(r.ReadChars(4)))
             r.ReadBytes(12)
             Anzahl = r.ReadInt32()
-            Assert.Equal(r.BaseStream.Length, 20 + 148L * Anzahl)
+            Assert.Equal(20 + 148L * Anzahl, r.BaseStream.Length)
             Dim Felder(Anzahl - 1)() As Integer
             For i = 0 To Anzahl - 1
                 Felder(i) = Enumerable.Range(0, 37).Select(Function(k) r.ReadInt32()).ToArray()
@@ -154,6 +154,18 @@ Public Class Schritt3Tests
 
         Assert.Equal({"A-G07-P1002 3/1"}, Meldungen)
         Assert.Equal(9, CInt(C1.RC))
+        Assert.False(Fenster.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub Schritt3_Abbrechen_endet_mit_RC1()
+        Umgebung.Starten().Dispose()
+        C1.RC = 0
+        Fenster = New Form7
+        Bedienen(Sub() Fenster.ShowDialog(), "Button2")
+
+        Assert.Empty(Meldungen)
+        Assert.Equal(1, CInt(C1.RC))
         Assert.False(Fenster.Visible)
     End Sub
 

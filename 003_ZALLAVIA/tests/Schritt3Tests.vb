@@ -158,6 +158,27 @@ Public Class Schritt3Tests
     End Sub
 
     <Fact>
+    Public Sub Wegsuche_verlaengert_die_Wege_um_neue_Spalten_ohne_die_alten_zu_loeschen()
+        ' Route 0 is done, route 1 is being built and has reached column 9 of 0 to 10.
+        Dim i As Byte
+        C1.DiPla_DimWeg = 10
+        ReDim C1.DiPla_Weg_X(100, 10), C1.DiPla_Weg_Y(100, 10), C1.DiPla_Weg_N(100, 10), C1.DiPla_Weg_M(100, 10), C1.DiPla_Weg_S(100, 10)
+        ReDim C1.DiPla_Weg_V(100, 10), C1.DiPla_Weg_W(100, 10), C1.DiPla_Weg_R(100, 10)
+        C1.DiPla_StartGleis(0) = 0 : C1.DiPla_StartGleis(1) = 1 : C1.DiPla_StartGleis(2) = 255
+        C1.DiPla_Index = 2
+        For i = 0 To 9
+            C1.DiPla_Weg_X(0, i) = i + 1 : C1.DiPla_Weg_X(1, i) = i + 1 : C1.DiPla_Weg_W(1, i) = "M"c
+        Next
+        C1.P60_DimDiAnpassenWege()
+
+        Assert.Equal(20, CInt(C1.DiPla_DimWeg))
+        Assert.Equal(Enumerable.Range(1, 10).Select(Function(x) CByte(x)), Enumerable.Range(0, 10).Select(Function(k) C1.DiPla_Weg_X(1, k)))
+        Assert.Equal(CByte(10), C1.DiPla_Weg_X(0, 9))
+        Assert.Equal("M"c, C1.DiPla_Weg_W(1, 9))
+        Assert.True(Enumerable.Range(11, 10).All(Function(k) C1.DiPla_Weg_X(1, k) = 255 AndAlso C1.DiPla_Weg_W(1, k) = "X"c))
+    End Sub
+
+    <Fact>
     Public Sub Schritt3_Abbrechen_endet_mit_RC1()
         Umgebung.Starten().Dispose()
         C1.RC = 0

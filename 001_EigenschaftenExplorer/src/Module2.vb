@@ -248,7 +248,7 @@ Module Module2
                                                       fGear9,
                                                       fGear10))
         Else
-            fWeight = Replace(IniLesenVehicle(DateinameINI, "Override_Vehicle", "Weight"), ",", ".")
+            fWeight = IniLesenVehicle(DateinameINI, "Override_Vehicle", "Weight")
             fMaxBreaks = IniLesenVehicle(DateinameINI, "Override_Vehicle", "MaxBreaks")
             fBreaks = IniLesenVehicle(DateinameINI, "Override_Vehicle", "Breaks")
             frm_Haupt.txt_Gewicht.Text = fWeight
@@ -307,8 +307,7 @@ Module Module2
 
         End If
 
-        ' Gear 1 controls are only ever shown here. Gears 2 to 10 are hidden when their ratio is
-        ' 0.
+        ' Each gear's controls are shown when its ratio is not 0 and hidden otherwise.
         If fGear1 <> 0 Then
 
             frm_Haupt.t_Stufe1.Visible = True
@@ -317,7 +316,10 @@ Module Module2
             frm_Haupt.l_g1.Visible = True
 
         Else
-
+            frm_Haupt.t_Stufe1.Visible = False
+            frm_Haupt.txt_Stufe1.Visible = False
+            frm_Haupt.l_Stufe1.Visible = False
+            frm_Haupt.l_g1.Visible = False
         End If
         'Gang2
         If fGear2 <> 0 Then
@@ -589,18 +591,22 @@ Module Module2
         Ziel.text = Wert2
 
     End Sub
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (
+    Private Function GetPrivateProfileString(
         ByVal lpApplicationName As String,
         ByVal lpSchlüsselName As String,
         ByVal lpDefault As String,
-        ByVal lpReturnedString As String,
+        ByRef lpReturnedString As String,
         ByVal nSize As Int32,
         ByVal lpFileName As String) As Int32
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (
+        Return Kernel32.GetPrivateProfileString(lpApplicationName, lpSchlüsselName, lpDefault, lpReturnedString, nSize, lpFileName)
+    End Function
+    Public Function WritePrivateProfileString(
          ByVal lpApplicationName As String,
          ByVal lpKeyName As String,
          ByVal lpString As String,
          ByVal lpFileName As String) As Int32
+        Return Kernel32.WritePrivateProfileString(lpApplicationName, lpKeyName, lpString, lpFileName)
+    End Function
     ''' <summary>
     ''' Reads a numeric INI entry as a string. A missing key comes back with length 0, so the
     ''' conversion fails, the error is swallowed and "0" is returned. Callers use 0 to mean the key

@@ -340,7 +340,7 @@ Partial Public Class Form7
 				Laenge = (TELLAVEL_LngZeilen * 100)
 		End Select
 		
-		AnfClsId = GBlock_GUID1_4(C1.SBlock_GleisTyp(s, 0, 0))
+		AnfClsId = GBlock_GUID1_4(C1.GBlock_GleisTyp(s, 0, 0))
 		
 		Pos_X = Adr_Breite_imSymbol
 		Pos_Y = Adr_Hoehe

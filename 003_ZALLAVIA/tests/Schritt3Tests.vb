@@ -126,6 +126,8 @@ Public Class Schritt3Tests
             Dim Signatur = Felder.ToDictionary(Function(f) f(24), Function(f) f(23))
             Assert.Equal(Enumerable.Range(1, Anzahl), Signatur.Keys.OrderBy(Function(k) k))
             For Each f In Felder
+                ' The class id (field 10) is the first part of the track's GUID (field 2).
+                Assert.Equal(f(2), f(10))
                 For Each k In {25, 28, 31, 34}
                     If f(k + 1) <> 0 Then Assert.Equal(Signatur(f(k + 1)), f(k))
                 Next

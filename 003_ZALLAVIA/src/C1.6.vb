@@ -279,6 +279,7 @@ Partial Public Class C1
                     ReDim Kno_LoeQC_PosY(Kno_Dim)
                     ReDim Kno_LoeQD_PosX(Kno_Dim)
                     ReDim Kno_LoeQD_PosY(Kno_Dim)
+                    ReDim Kno_KzFrei(Kno_Dim)
                 Case "KnotenReferenz"
                     x = Mid(sParmWert, 10, 3)
                     Kno_AnzProKnoten(x) = Mid(sParmWert, 21, 4)

@@ -61,6 +61,8 @@ Public Class Schritt3Tests
         Finally
             Uhr.Dispose()
             Knopfuhr.Dispose()
+            ' A failed run must not leave the step open for the tests after it.
+            If Fenster IsNot Nothing AndAlso Fenster.Visible Then Fenster.Hide()
         End Try
     End Sub
 

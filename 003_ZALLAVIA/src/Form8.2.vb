@@ -23,24 +23,24 @@ Partial Public Class Form8
     ''' Buffer for one Gleis element in document order: node type (1 start, 2 attribute, 3 text, 15
     ''' end), name, value, and the empty-element flag of its element.
     ''' </summary>
-    Dim Xml_NodeType() As Byte
-    Dim Xml_Name() As String
-    Dim Xml_Value() As String
-    Dim Xml_KzLeer() As Boolean
+    Dim Xml_NodeType(10) As Byte
+    Dim Xml_Name(10) As String
+    Dim Xml_Value(10) As String
+    Dim Xml_KzLeer(10) As Boolean
     Dim Xml_Index As Long
-    Dim Xml_Dim As Long
+    Dim Xml_Dim As Long = 10
 
-    Dim SchaSigNr() As String
-    Dim SchaSigId() As Short
-    Dim SchaSigGlNr() As Short
-    Dim SchaSigKonZi() As Short
+    Dim SchaSigNr(10) As String
+    Dim SchaSigId(10) As Short
+    Dim SchaSigGlNr(10) As Short
+    Dim SchaSigKonZi(10) As Short
     Dim SchaSig_Index As Short
-    Dim SchaSig_Dim As Short
+    Dim SchaSig_Dim As Short = 10
 
-    Dim StreSigNr() As String
-    Dim StreSigId() As Short
+    Dim StreSigNr(10) As String
+    Dim StreSigId(10) As Short
     Dim StreSig_Index As Short
-    Dim StreSig_Dim As Short
+    Dim StreSig_Dim As Short = 10
 
     ''' <summary>
     ''' Copies the layout file DSN to PlxTemp1.Xml. Each Gleis outside a Kollektor is buffered until
@@ -481,11 +481,10 @@ Partial Public Class Form8
                         ' Convert.ToInt32 throws on text that is not an integer or exceeds the
                         ' Int32 range.
                         KeyId = Convert.ToInt32(reader.Value)              ' (Format: 10.Ziffer abgeschnitten)
-                        ' Values up to 65535 are ignored. Examples: 65540 -> 4, 131080 -> 9.
-                        ' 131072 -> 1, because the upper band subtracts 131071.
+                        ' Values up to 65535 are ignored. Examples: 65540 -> 4, 131080 -> 8.
                         If KeyId > 65535 Then
                             If KeyId > 131071 Then
-                                IstKeyId = KeyId - 131071
+                                IstKeyId = KeyId - 131072
                             Else
                                 IstKeyId = KeyId - 65536
                             End If

@@ -6,25 +6,25 @@ Partial Public Class Form8
     ''' <summary>
     ''' Tracks collected from system "5", in the same layout as the Xml tables.
     ''' </summary>
-    Private XmlGleis_NodeType() As Byte
-    Private XmlGleis_Name() As String
-    Private XmlGleis_Value() As String
-    Private XmlGleis_KzLeer() As Boolean
+    Private XmlGleis_NodeType(100) As Byte
+    Private XmlGleis_Name(100) As String
+    Private XmlGleis_Value(100) As String
+    Private XmlGleis_KzLeer(100) As Boolean
     Private XmlGleis_Index As Long
-    Private XmlGleis_Dim As Long
-    Private XmlVerbi_NodeType() As Byte
-    Private XmlVerbi_Name() As String
-    Private XmlVerbi_Value() As String
-    Private XmlVerbi_KzLeer() As Boolean
+    Private XmlGleis_Dim As Long = 100
+    Private XmlVerbi_NodeType(10) As Byte
+    Private XmlVerbi_Name(10) As String
+    Private XmlVerbi_Value(10) As String
+    Private XmlVerbi_KzLeer(10) As Boolean
     Private XmlVerbi_Index As Long
-    Private XmlVerbi_Dim As Long
-    Private XmlGl5323ID() As String
+    Private XmlVerbi_Dim As Long = 10
+    Private XmlGl5323ID(10) As String
     Private XmlGl5323ID_Index As Long
-    Private XmlGl5323ID_Dim As Long
+    Private XmlGl5323ID_Dim As Long = 10
     ''' <summary>
     ''' Name/value pairs. Plx_KontInd counts the used entries.
     ''' </summary>
-    Private Plx_Kontakte() As String
+    Private Plx_Kontakte(30) As String
     Private Plx_KontInd As Long
     Private TestStop As Byte
 
@@ -167,9 +167,8 @@ Partial Public Class Form8
                                     Case XmlNodeType.Attribute
                                         PlxWriter.WriteAttributeString(Xml_Name(XmlInd), Xml_Value(XmlInd))
                                         ' An empty element yields no EndElement node from the
-                                        ' reader, so it is closed here after its last attribute
-                                        ' unless text follows.
-                                        If Xml_NodeType(XmlInd + 1) <> XmlNodeType.Text And Xml_KzLeer(XmlInd) Then PlxWriter.WriteEndElement()
+                                        ' reader, so it is closed here after its last attribute.
+                                        If Xml_NodeType(XmlInd + 1) <> XmlNodeType.Attribute And Xml_KzLeer(XmlInd) Then PlxWriter.WriteEndElement()
                                     Case XmlNodeType.Text
                                         If Kz_Kontaktziel And Xml_Name(XmlInd - 1) = "KontaktZiel" Then
                                             PlxWriter.WriteString(EEP_KontaktZiel)
@@ -378,7 +377,7 @@ EndeLoop:
                                     Case XmlNodeType.Element : PlxWriter.WriteStartElement(Xml_Name(AttribInd))
                                     Case XmlNodeType.Attribute
                                         PlxWriter.WriteAttributeString(Xml_Name(AttribInd), Xml_Value(AttribInd))
-                                        If Xml_NodeType(AttribInd + 1) <> XmlNodeType.Text And Xml_KzLeer(AttribInd) Then PlxWriter.WriteEndElement()
+                                        If Xml_NodeType(AttribInd + 1) <> XmlNodeType.Attribute And Xml_KzLeer(AttribInd) Then PlxWriter.WriteEndElement()
                                     Case XmlNodeType.Text
                                         If Kz_Kontaktziel And Xml_Name(AttribInd - 1) = "KontaktZiel" Then
                                             PlxWriter.WriteString(EEP_KontaktZiel)

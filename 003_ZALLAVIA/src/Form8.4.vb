@@ -32,7 +32,7 @@ Partial Public Class Form8
 	''' <summary>
 	''' Only entries 0 to ZugInd - 1 are searched.
 	''' </summary>
-	Public Shared ZugTab() As String
+	Public Shared ZugTab(10) As String
 	
 	'======================================================================
 	Private Sub P35_Layer6Erstellen()
@@ -165,6 +165,7 @@ Partial Public Class Form8
 							
 							' Collector for system "6": Pos at the world centre with height KollZ,
 							' Dir and Nor from the stored values, and Bin fixed upward at (0,0,1).
+							KollZ = C1.TELLAVEL_Loz.ToString
 							TempWriter.WriteStartElement("Kollektor")
 							TempWriter.WriteAttributeString("id", NextKollId.ToString)
 							
@@ -397,11 +398,13 @@ Partial Public Class Form8
 				' the most recent stil.
 				If GtypName = "Gleis" And StilWert = "5323" Then
 					
+					P11_PunktKommaWandlung("PtoK", StrX)
 					NeuX = CInt(StrX)
 					NeuX = NeuX + DiffX
 					StrX = NeuX.ToString
 					XmlGleis_Value(IndX) = StrX
 					
+					P11_PunktKommaWandlung("PtoK", StrY)
 					NeuY = CInt(StrY)
 					NeuY = NeuY + DiffY
 					StrY = NeuY.ToString

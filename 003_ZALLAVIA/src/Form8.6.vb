@@ -5,8 +5,8 @@ Partial Public Class Form8
 #Region " Deklarationen "
 
     Private EEP_SoundAnz As Byte
-    Private EEP_SoundName() As String
-    Private Plx_KontDim As Long
+    Private EEP_SoundName(0) As String
+    Private Plx_KontDim As Long = 30
 
 #End Region
 
@@ -191,7 +191,8 @@ Partial Public Class Form8
                             TELLAVEL_HoeheOben = TELLAVEL_HoeheOben - hoehe
                             TELLAVEL_NeueZeile = False
                         End If
-                        Xml_Value(Ind10 + 3) = TELLAVEL_HoeheOben.ToString : Exit Sub
+                        Xml_Value(Ind10 + 3) = TELLAVEL_HoeheOben.ToString
+                        P11_PunktKommaWandlung("KtoP", Xml_Value(Ind10 + 3)) : Exit Sub
                     End If
                 End If
             End If
@@ -346,8 +347,8 @@ Partial Public Class Form8
 
                         LoesFlg = False : Plx_KontInd = 0
 
-
-                        P61_SchaltAutosErstellen()
+                        ' Switching vehicles are added only when at least one train ID was found.
+                        If HoechsteZugID > 0 Then P61_SchaltAutosErstellen()
 
 
                         For Ind58 = 0 To Xml_Index - 1

@@ -34,14 +34,14 @@ Partial Public Class Form8
 	'------------------------------------------------------------------
 	'Programmteil SoundsEinfügen
 	'------------------------------------------------------------------
-	Dim EEP_SoundNeu() As Boolean
+	Dim EEP_SoundNeu(0) As Boolean
 	'-------------------------------------------------------------------
 	' Programmteil für "Zug/Signal Kollektor"
 	'-------------------------------------------------------------------
-	Public Shared Koinf_Zug(,) As String
-	Public Shared Koinf_SIR(,) As Char
-	Public Shared Koinf_Ind() As Byte 'Anzahl der Einträge je Kontaktgruppe
-	Public Shared ZugDim As Short
+	Public Shared Koinf_Zug(51, 0) As String
+	Public Shared Koinf_SIR(51, 0) As Char
+	Public Shared Koinf_Ind(51) As Byte 'Anzahl der Einträge je Kontaktgruppe
+	Public Shared ZugDim As Short = 10
 	
 	Private Sub P99_ProgrammEnde()
 		'-------------------------------------------------------------------

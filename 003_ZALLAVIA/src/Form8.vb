@@ -56,32 +56,32 @@ Partial Public Class Form8
     Dim TELLAVEL_NeueZeile As Boolean
     Dim KzFehlerSchaltauto As Boolean
     'Eigenschaften
-    Dim KonParmName() As String
-    Dim KonParmValue() As String
-    Dim MelParmName() As String
-    Dim MelParmValue() As String
-    Dim SigParmName() As String
-    Dim SigParmValue() As String
-    Dim UmkParmName() As String
-    Dim UmkParmValue() As String
-    Dim FuhParmName() As String
-    Dim FuhParmValue() As String
-    Dim ZvbParmName() As String
-    Dim ZvbParmValue() As String
-    Dim OrtParmName() As String
-    Dim OrtParmValue() As String
-    Dim RolParmName() As String
-    Dim RolParmValue() As String
-    Dim ZgmParmName() As String
-    Dim ZgmParmValue() As String
-    Dim MotParmName() As String
-    Dim MotParmValue() As String
+    Dim KonParmName(28) As String
+    Dim KonParmValue(28) As String
+    Dim MelParmName(6) As String
+    Dim MelParmValue(6) As String
+    Dim SigParmName(1) As String
+    Dim SigParmValue(1) As String
+    Dim UmkParmName(26) As String
+    Dim UmkParmValue(26) As String
+    Dim FuhParmName(1) As String
+    Dim FuhParmValue(1) As String
+    Dim ZvbParmName(11) As String
+    Dim ZvbParmValue(11) As String
+    Dim OrtParmName(3) As String
+    Dim OrtParmValue(3) As String
+    Dim RolParmName(15) As String
+    Dim RolParmValue(15) As String
+    Dim ZgmParmName(1) As String
+    Dim ZgmParmValue(1) As String
+    Dim MotParmName(3) As String
+    Dim MotParmValue(3) As String
     Dim GtrParmName As String
     Dim GtrParmValue As String
     Dim GngParmName As String
     Dim GngParmValue As String
-    Dim AchParmName() As String
-    Dim AchParmValue() As String
+    Dim AchParmName(1) As String
+    Dim AchParmValue(1) As String
     '---------------------------
     'Feldnamen  Feldwert
     '---------- --------
@@ -247,6 +247,8 @@ Partial Public Class Form8
         'Anzeige Infobox
         '---------------
         KzEnde = False
+        Button3.BackColor = System.Drawing.Color.Lime
+        Button3.Enabled = True
         Button1.BackColor = System.Drawing.Color.LightGray
         Button1.Enabled = False
         ProgressBar1.Maximum = 10
@@ -255,6 +257,9 @@ Partial Public Class Form8
 
         ' The abort flag is cleared so that a previous cancel does not stop this run.
         C1.KzAbbruch = False
+        ' Form0 shows this form again for every step 4, so the run's counters and tables start anew.
+        EEP_KoZiel_High = 0 : EEP_KeyId_High = 0 : NextKollId = 0 : HoechsteZugID = 0 : HoechsteSchAutoNr = 0
+        DreibeinBer = False : SchaSig_Index = 0 : XmlGleis_Index = 0 : XmlVerbi_Index = 0 : XmlGl5323ID_Index = 0
 
         ' Indexes and values follow the tables above. "n" marks a value that is filled in per
         ' object.
@@ -418,12 +423,10 @@ Partial Public Class Form8
 
         'Wenn Aufruf via Start/Exit und !KzEnde --> C1.KzAbbruch = True
         '--------------------------------------------------------------
-        C1.RC = 9
-        ' When KzEnde is set, closing only raises the abort flag; otherwise the program is ended.
-        ' RC 9 is set in both cases.
-        If KzEnde Then
+        ' A close through P99_ProgrammEnde (KzEnde set) keeps the RC of the run or of Button2.
+        If Not KzEnde Then
+            C1.RC = 9
             C1.KzAbbruch = True
-        Else
             P99_ProgrammEnde()
         End If
 
@@ -516,8 +519,7 @@ Partial Public Class Form8
         P35_Layer6Erstellen()
         If C1.RC = 9 Then Exit Sub
         ProgressBar1.Value = 5
-        ' Switching vehicles are added only when at least one train ID was found.
-        If HoechsteZugID > 0 Then P60_SchaltAutosEinfuegen(DSN)
+        P60_SchaltAutosEinfuegen(DSN)
         ProgressBar1.Value = 6
         '-------------------------------------------------------------------------
         'Lädt die Objekte *.g und *.w, um die Referenzen zu prüfen und ggf. zu ändern

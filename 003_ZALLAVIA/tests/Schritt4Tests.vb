@@ -5,7 +5,6 @@ Imports ZALLAVIA
 Public Class Schritt4Tests
     Implements IDisposable
 
-    Private Shared Meldungen As New List(Of String)
     Private Shared Ordner As String
 
     ' A small EEP layout: track 1 (railway) carries the contacts, track 10 (stil 36, circuit M 5) is the
@@ -81,7 +80,8 @@ Public Class Schritt4Tests
     End Sub
 
     ' Shows the form as Form0 does and clicks the buttons once it is on screen; messages (Form9) are
-    ' closed at once and their codes kept. Two timers, as a timer does not tick inside its own handler.
+    ' closed at once and their codes kept in Umgebung.Meldungen. Two timers, as a timer does not tick
+    ' inside its own handler.
     Private Shared Sub Zeigen(f As Form, ParamArray knoepfe() As String)
         Meldungen.Clear()
         Dim klicker As New Timer With {.Interval = 50}, schliesser As New Timer With {.Interval = 50}

@@ -139,7 +139,9 @@ Partial Public Class Form8
                         Call P13_NaechsterTabellenPlatz(Xml_Index, Xml_Dim)
 
                     Else
-                        writer.WriteEndElement()
+                        ' An element the layout closes with an end tag keeps it in every copy, so that
+                        ' P35 and P60 also meet the end of an empty Gleissystem or Fuhrpark.
+                        writer.WriteFullEndElement()
                     End If
                     ' Cleared only after the EndElement has been handled, so the Kollektor's own
                     ' closing tag is still written by the branch above.

@@ -208,7 +208,7 @@ Partial Public Class Form8
                                 Xml_KzLeer(Xml_Index) = ReaderLeerKz
                                 P13_NaechsterTabellenPlatz(Xml_Index, Xml_Dim)
                             Else
-                                PlxWriter.WriteEndElement()
+                                PlxWriter.WriteFullEndElement()
                             End If
                         End If
                         ' Reset after the Gleis check, so tracks inside a Kollektor are passed
@@ -398,7 +398,7 @@ EndeLoop:
                             Xml_KzLeer(Xml_Index) = ReaderLeerKz
                             P13_NaechsterTabellenPlatz(Xml_Index, Xml_Dim)
                         Else
-                            PlxWriter.WriteEndElement()
+                            PlxWriter.WriteFullEndElement()
                         End If
                     End If
                     If PlxReader.Name = "Kollektor" Then Kz_Kollektor = False

@@ -234,7 +234,7 @@ Partial Public Class Form8
 							
 						Else
 							
-							TempWriter.WriteEndElement()
+							TempWriter.WriteFullEndElement()
 							
 						End If
 						

@@ -332,7 +332,7 @@ Plx_NeuAnlSchAutoExit:
 							Plx_Writer.WriteString(FileReader.Value)
 						End If
 					Case XmlNodeType.EndElement
-						Plx_Writer.WriteEndElement()
+						Plx_Writer.WriteFullEndElement()
 				End Select
 			End With
 		End While

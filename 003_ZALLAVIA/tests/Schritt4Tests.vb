@@ -9,6 +9,7 @@ Public Class Schritt4Tests
 
     ' A small EEP layout: track 1 (railway) carries the contacts, track 10 (stil 36, circuit M 5) is the
     ' switch and switching-car track, track 11 (stil 5323, circuit B 5) is the TELLAVEL symbol track.
+    ' The panel system 6 is empty, as in the sample layout.
     Private Shared Function Anlage() As XElement
         Return <sutrackp>
                    <Version EEP="10.0"/>
@@ -31,11 +32,7 @@ Public Class Schritt4Tests
                        </Gleis>
                        <Gleisverbindung Gleis1="10" Gleis2="11"/>
                    </Gleissystem>
-                   <Gleissystem GleissystemID="6">
-                       <Gleis GleisID="20" Key_Id="4" stil="1">
-                           <Dreibein><Vektor x="0" y="0" z="0">Pos</Vektor></Dreibein>
-                       </Gleis>
-                   </Gleissystem>
+                   <Gleissystem GleissystemID="6"></Gleissystem>
                    <Fuhrpark FuhrparkID="1">
                        <Zugverband ZugID="1" name="#Zug1"><Gleisort gleissystemID="1" gleisID="1"/></Zugverband>
                    </Fuhrpark>
@@ -145,7 +142,7 @@ Public Class Schritt4Tests
         Assert.Equal(CStr(CInt(mel.@Key_Id) + 131072), k(1).@SignalData)
         ' The TELLAVEL tracks are now in system 6, moved to the world centre, under a new collector.
         Dim sys6 = x.Elements("Gleissystem").First(Function(g) g.@GleissystemID = "6")
-        Assert.Equal({"20", "10", "11"}, sys6.Elements("Gleis").Select(Function(g) g.@GleisID).ToArray())
+        Assert.Equal({"10", "11"}, sys6.Elements("Gleis").Select(Function(g) g.@GleisID).ToArray())
         Assert.Equal("10", sys6.Element("Gleisverbindung").@Gleis1)
         Dim pos = gleis("11").Descendants("Vektor").First()
         Assert.Equal({"5000", "2500"}, {pos.@x, pos.@y})
@@ -169,7 +166,7 @@ Public Class Schritt4Tests
         Assert.Equal(0, CInt(C1.RC))
         Dim x = XDocument.Load(Path.Combine(Ordner, "Anlage_TELLAVEL.anl3")).Root
         Assert.Empty(x.Descendants("Zugverband"))
-        Assert.Equal(3, x.Elements("Gleissystem").Last().Elements("Gleis").Count())
+        Assert.Equal(2, x.Elements("Gleissystem").Last().Elements("Gleis").Count())
     End Sub
 
     <Fact>

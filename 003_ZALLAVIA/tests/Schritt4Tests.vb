@@ -58,6 +58,8 @@ Public Class Schritt4Tests
         For Each f In GetType(C1).GetFields()
             If f.Name.StartsWith("Tak_") AndAlso f.FieldType.IsArray Then f.SetValue(Nothing, Array.CreateInstance(f.FieldType.GetElementType, 11))
         Next
+        ' The tables' bound as the arrays now have it: a later step 3 grows them from there.
+        C1.Tak_Dimension = 10
         Zeile(0, "W"c, "A"c, 5, 0, 0)
         Zeile(1, "B"c, "3"c, 1, 1, 3)
         C1.Tak_Index = 2

@@ -268,8 +268,7 @@ Partial Public Class Form7
                 Dim_LfdSigNrSK = Dim_LfdSigNrSK + 100
                 ReDim Preserve LfdSigNrSK(Dim_LfdSigNrSK)
             End If
-            ' Signatures step by 60 per track number, continuing from wherever Signr stood before
-            ' this run.
+            ' Signatures step by 60 per track number, from where P13 set Signr.
             LfdSigNrSK(lfdfhm_TMP) = Signr
             Signr = Signr + 60
 

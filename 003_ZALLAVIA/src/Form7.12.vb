@@ -99,6 +99,7 @@ Partial Public Class Form7
 		Dim Index As Short
 		
 		C1.AnzZiele = 0
+		Array.Clear(C1.ZielRef, 0, C1.ZielRef.Length)
 		
 		' 255 in StaZi_Gleis_X marks an entry without a track. The partner entry in StaZi_Gleis_P
 		' gets its own target number right after.
@@ -233,7 +234,7 @@ Partial Public Class Form7
 		AnzGleise = (TELLAVEL_AnzZeilen * TELLAVEL_AnzGleiseProTELLAVELZeile) + 1
 		
 		' Every track gets a signature 60 above the previous one. Signr is not reset here, so
-		' numbering continues from earlier calls. The array grows by 100 whenever the index
+		' numbering continues after the control block's. The array grows by 100 whenever the index
 		' reaches its last slot.
 		For Index1 = 1 To AnzGleise
 			If Index1 = Dim_LfdSigNrTELLAVEL - 1 Then

@@ -136,6 +136,8 @@ TELLAVELGefunden:
 		
 		C1.KzFehler = False
 		TELLAVEL_WeiStra_Ind = 0
+		TELLAVEL_WeiStep_Ind = 0
+		ReDim TELLAVEL_WeiStep_X(TELLAVEL_WeiStep_Dim), TELLAVEL_WeiStep_Y(TELLAVEL_WeiStep_Dim), TELLAVEL_WeiStep_N(TELLAVEL_WeiStep_Dim), TELLAVEL_WeiStep_M(TELLAVEL_WeiStep_Dim), TELLAVEL_WeiStep_S(TELLAVEL_WeiStep_Dim), TELLAVEL_WeiStep_V(TELLAVEL_WeiStep_Dim), TELLAVEL_WeiStep_W(TELLAVEL_WeiStep_Dim), TELLAVEL_WeiStep_R(TELLAVEL_WeiStep_Dim)
 		For i = 0 To 51
 			TELLAVEL_WeiStra_Start(i) = 255
 			TELLAVEL_WeiStra_Ziel(i) = 255

@@ -197,6 +197,8 @@ Partial Public Class Form7
 
         AnzZiele = 0
         AnzSteuerGleise = 0
+        SteuerGleisZielNr = 9101 : TELLAVELGleisZielNr = 5001 : Signr = 19748000
+        SprArbInd = 0
 
     End Sub
     ''' <summary>

@@ -150,6 +150,21 @@ Public Class Schritt3Tests
     End Sub
 
     <Fact>
+    Public Sub Schritt3_zweimal_gibt_dieselben_Kontakte()
+        Dim Kontakte As Func(Of String()) = Function() Enumerable.Range(0, C1.Tak_Index).Select(Function(i) C1.Tak_ZielTyp(i) & C1.Tak_Typ(i) & " " & C1.Tak_ZielNr(i) & "/" & C1.Tak_ZielAdresse(i) & "/" & C1.Tak_Funktion(i) & "/" & C1.Tak_KontaktAdresse(i) & "/" & C1.Tak_BedSchaltNr(i)).ToArray()
+        Umgebung.Starten().Dispose()
+        Fenster = Form0.FormSchritt3
+        Plan(False)
+        Bedienen(Sub() Fenster.ShowDialog(), "Button1", "Button4", "Button3")
+        Dim Erste = Kontakte()
+        Plan(False)
+        Bedienen(Sub() Fenster.ShowDialog(), "Button1", "Button4", "Button3")
+
+        Assert.Empty(Meldungen)
+        Assert.Equal(Erste, Kontakte())
+    End Sub
+
+    <Fact>
     Public Sub Schritt3_meldet_ein_Symbol_ohne_Gleis_und_endet_mit_RC9()
         Umgebung.Starten().Dispose()
         Plan(True)

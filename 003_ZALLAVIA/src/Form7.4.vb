@@ -198,7 +198,7 @@ Partial Public Class Form7
         AnzZiele = 0
         AnzSteuerGleise = 0
         SteuerGleisZielNr = 9101 : TELLAVELGleisZielNr = 5001 : Signr = 19748000
-        SprArbInd = 0
+        SprArbInd = 0 : RefNr_SKA = -20001 : RefNr_TELLAVEL = -60001
 
     End Sub
     ''' <summary>

@@ -150,8 +150,10 @@ Public Class Schritt3Tests
     End Sub
 
     <Fact>
-    Public Sub Schritt3_zweimal_gibt_dieselben_Kontakte()
-        Dim Kontakte As Func(Of String()) = Function() Enumerable.Range(0, C1.Tak_Index).Select(Function(i) C1.Tak_ZielTyp(i) & C1.Tak_Typ(i) & " " & C1.Tak_ZielNr(i) & "/" & C1.Tak_ZielAdresse(i) & "/" & C1.Tak_Funktion(i) & "/" & C1.Tak_KontaktAdresse(i) & "/" & C1.Tak_BedSchaltNr(i)).ToArray()
+    Public Sub Schritt3_zweimal_gibt_dieselben_Kontakte_und_Bloecke()
+        ' The contacts, and the blocks whose track heights step 4 reads as control track numbers.
+        Dim Kontakte As Func(Of String()) = Function() Enumerable.Range(0, C1.Tak_Index).Select(Function(i) C1.Tak_ZielTyp(i) & C1.Tak_Typ(i) & " " & C1.Tak_ZielNr(i) & "/" & C1.Tak_ZielAdresse(i) & "/" & C1.Tak_Funktion(i) & "/" & C1.Tak_KontaktAdresse(i) & "/" & C1.Tak_BedSchaltNr(i)).
+            Concat({"Beispiel_STA.bl11", "Beispiel_TELLAVEL.bl11"}.Select(Function(d) Convert.ToBase64String(File.ReadAllBytes(C1.Pfad_EEP & "Blocks\Track_objects_control\TELLAVEL\" & d)))).ToArray()
         Umgebung.Starten().Dispose()
         Fenster = Form0.FormSchritt3
         Plan(False)

@@ -389,30 +389,7 @@ Partial Public Class C1
                 Case "Kontakt"
                     ' The contacts are numbered from 0 without gaps.
                     x = Mid(sParmWert, 4, 5)
-                    If x >= Tak_Dimension Then
-                        Tak_Dimension = Tak_Dimension + 10
-                        ReDim Preserve Tak_ZielTyp(Tak_Dimension)
-                        ReDim Preserve Tak_Typ(Tak_Dimension)
-                        ReDim Preserve Tak_ZielNr(Tak_Dimension)
-                        ReDim Preserve Tak_ZielAdresse(Tak_Dimension)
-                        ReDim Preserve Tak_EEPKontaktZiel(Tak_Dimension)
-                        ReDim Preserve Tak_EEPKeyId(Tak_Dimension)
-                        ReDim Preserve Tak_KontaktAdresseTyp(Tak_Dimension)
-                        ReDim Preserve Tak_KontaktAdresse(Tak_Dimension)
-                        ReDim Preserve Tak_AdrInGleis(Tak_Dimension)
-                        ReDim Preserve Tak_Richtung(Tak_Dimension)
-                        ReDim Preserve Tak_Funktion(Tak_Dimension)
-                        ReDim Preserve Tak_AnfangOderEnde(Tak_Dimension)
-                        ReDim Preserve Tak_Verzoegerung(Tak_Dimension)
-                        ReDim Preserve Tak_Umkehr(Tak_Dimension)
-                        ReDim Preserve Tak_Filter(Tak_Dimension)
-                        ReDim Preserve Tak_Route(Tak_Dimension)
-                        ReDim Preserve Tak_Signal(Tak_Dimension)
-                        ReDim Preserve Tak_SigHalt(Tak_Dimension)
-                        ReDim Preserve Tak_SigFahrt(Tak_Dimension)
-                        ReDim Preserve Tak_BedSchaltNr(Tak_Dimension)
-                        ReDim Preserve Tak_BedValue(Tak_Dimension)
-                    End If
+                    If x >= Tak_Dimension Then Call P71A_TakTabelleErhoehen()
                     Tak_ZielTyp(x) = Mid(sParmWert, 18, 1)
                     Tak_Typ(x) = Mid(sParmWert, 28, 1)
                     Tak_ZielNr(x) = Mid(sParmWert, 37, 5)
@@ -449,6 +426,33 @@ Partial Public Class C1
         Loop
         Datei.Close()
 
+    End Sub
+
+    Public Shared Sub P71A_TakTabelleErhoehen()
+        ' Full table: grow every parallel Tak_ array by 10 at once, since they share one
+        ' index. ReDim Preserve keeps the filled entries, and ReDim (n) gives slots 0 to n.
+        Tak_Dimension = Tak_Dimension + 10
+        ReDim Preserve Tak_ZielTyp(Tak_Dimension)
+        ReDim Preserve Tak_Typ(Tak_Dimension)
+        ReDim Preserve Tak_ZielNr(Tak_Dimension)
+        ReDim Preserve Tak_ZielAdresse(Tak_Dimension)
+        ReDim Preserve Tak_EEPKontaktZiel(Tak_Dimension)
+        ReDim Preserve Tak_EEPKeyId(Tak_Dimension)
+        ReDim Preserve Tak_KontaktAdresseTyp(Tak_Dimension)
+        ReDim Preserve Tak_KontaktAdresse(Tak_Dimension)
+        ReDim Preserve Tak_AdrInGleis(Tak_Dimension)
+        ReDim Preserve Tak_Richtung(Tak_Dimension)
+        ReDim Preserve Tak_Funktion(Tak_Dimension)
+        ReDim Preserve Tak_AnfangOderEnde(Tak_Dimension)
+        ReDim Preserve Tak_Verzoegerung(Tak_Dimension)
+        ReDim Preserve Tak_Umkehr(Tak_Dimension)
+        ReDim Preserve Tak_Filter(Tak_Dimension)
+        ReDim Preserve Tak_Route(Tak_Dimension)
+        ReDim Preserve Tak_Signal(Tak_Dimension)
+        ReDim Preserve Tak_SigHalt(Tak_Dimension)
+        ReDim Preserve Tak_SigFahrt(Tak_Dimension)
+        ReDim Preserve Tak_BedSchaltNr(Tak_Dimension)
+        ReDim Preserve Tak_BedValue(Tak_Dimension)
     End Sub
 
     ''' <summary>

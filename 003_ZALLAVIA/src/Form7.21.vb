@@ -13,30 +13,7 @@ Partial Class Form7
 		'============================================
 		If Tak_Index < Tak_Dimension Then
 		Else
-			' Full table: grow every parallel Tak_ array by 10 at once, since they share one
-			' index. ReDim Preserve keeps the filled entries, and ReDim (n) gives slots 0 to n.
-			Tak_Dimension = Tak_Dimension + 10
-			ReDim Preserve Tak_ZielTyp(Tak_Dimension)
-			ReDim Preserve Tak_Typ(Tak_Dimension)
-			ReDim Preserve Tak_ZielNr(Tak_Dimension)
-			ReDim Preserve Tak_ZielAdresse(Tak_Dimension)
-			ReDim Preserve Tak_EEPKontaktZiel(Tak_Dimension)
-			ReDim Preserve Tak_EEPKeyId(Tak_Dimension)
-			ReDim Preserve Tak_KontaktAdresseTyp(Tak_Dimension)
-			ReDim Preserve Tak_KontaktAdresse(Tak_Dimension)
-			ReDim Preserve Tak_AdrInGleis(Tak_Dimension)
-			ReDim Preserve Tak_Richtung(Tak_Dimension)
-			ReDim Preserve Tak_Funktion(Tak_Dimension)
-			ReDim Preserve Tak_AnfangOderEnde(Tak_Dimension)
-			ReDim Preserve Tak_Verzoegerung(Tak_Dimension)
-			ReDim Preserve Tak_Umkehr(Tak_Dimension)
-			ReDim Preserve Tak_Filter(Tak_Dimension)
-			ReDim Preserve Tak_Route(Tak_Dimension)
-            ReDim Preserve Tak_Signal(Tak_Dimension)
-			ReDim Preserve Tak_SigHalt(Tak_Dimension)
-			ReDim Preserve Tak_SigFahrt(Tak_Dimension)
-			ReDim Preserve Tak_BedSchaltNr(Tak_Dimension)
-			ReDim Preserve Tak_BedValue(Tak_Dimension)
+			Call C1.P71A_TakTabelleErhoehen()
 		End If
 		If Kon_ZielNr = 2 Then TestStop = 1
 		Tak_ZielTyp(Tak_Index) = Kon_ZielTyp

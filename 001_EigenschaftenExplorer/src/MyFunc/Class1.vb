@@ -73,8 +73,10 @@ Namespace Global.MyFunc
             Dim Datei As String = ScanPfad & "\index.ini"
             Dim Index As List(Of String()) = Zeilen(Datei)
             Dim Eintraege As New List(Of String)
-            Do While Wert(Index, "Index", CStr(Start + Eintraege.Count)) <> ""
-                Eintraege.Add(Wert(Index, "Index", CStr(Start + Eintraege.Count)))
+            Dim Eintrag As String = Wert(Index, "Index", CStr(Start))
+            Do While Eintrag <> ""
+                Eintraege.Add(Eintrag)
+                Eintrag = Wert(Index, "Index", CStr(Start + Eintraege.Count))
             Loop
             Eintraege.Add(Datei)
             Return Eintraege

@@ -1,16 +1,10 @@
 ''' <summary>
-''' One node of the category tree as Module1's readers build it: the files it was read from, its
-''' place in the tree (Ebene_1 to Ebene_7) and, for a sub-entry, the values of its numbered INF
-''' section (FilterSection selects its models in Models.db).
+''' One node of the category tree as Module1's readers build it: its place in the tree (Ebene_1 to
+''' Ebene_7) and, for a sub-entry, the INF section whose models it lists (FilterSection selects
+''' them in Models.db). The readers hand over more of what they read; the program uses only these.
 ''' </summary>
 Public Class C_Kategorie
     Public ReadOnly Property FilterSection As String
-    Public ReadOnly Property IniPfad As String
-    Public ReadOnly Property InfPfad As String
-    Public ReadOnly Property ScanPfad As String
-    Public ReadOnly Property IniDatei As String
-    Public ReadOnly Property InfDatei As String
-    Public ReadOnly Property Merkmale As Boolean()
     Public ReadOnly Property Ebene_1 As String
     Public ReadOnly Property Ebene_2 As String
     Public ReadOnly Property Ebene_3 As String
@@ -18,13 +12,6 @@ Public Class C_Kategorie
     Public ReadOnly Property Ebene_5 As String
     Public ReadOnly Property Ebene_6 As String
     Public ReadOnly Property Ebene_7 As String
-    Public ReadOnly Property IstUntereintrag As Boolean
-    Public ReadOnly Property IstUeberschrift As Boolean
-    Public ReadOnly Property AnzZeichen As Integer
-    Public ReadOnly Property Icon As String
-    Public ReadOnly Property TypeWert As String
-    Public ReadOnly Property Werte As List(Of String)
-    Public ReadOnly Property Index As Integer
 
     Public Sub New(FilterSection As String, IniPfad As String, InfPfad As String, ScanPfad As String,
                    IniDatei As String, InfDatei As String,
@@ -35,12 +22,6 @@ Public Class C_Kategorie
                    IstUntereintrag As Boolean, IstUeberschrift As Boolean, AnzZeichen As Integer,
                    Icon As String, TypeWert As String, Werte As List(Of String), Index As Integer)
         Me.FilterSection = FilterSection
-        Me.IniPfad = IniPfad
-        Me.InfPfad = InfPfad
-        Me.ScanPfad = ScanPfad
-        Me.IniDatei = IniDatei
-        Me.InfDatei = InfDatei
-        Me.Merkmale = {Merkmal1, Merkmal2, Merkmal3, Merkmal4, Merkmal5, Merkmal6}
         Me.Ebene_1 = Ebene_1
         Me.Ebene_2 = Ebene_2
         Me.Ebene_3 = Ebene_3
@@ -48,12 +29,5 @@ Public Class C_Kategorie
         Me.Ebene_5 = Ebene_5
         Me.Ebene_6 = Ebene_6
         Me.Ebene_7 = Ebene_7
-        Me.IstUntereintrag = IstUntereintrag
-        Me.IstUeberschrift = IstUeberschrift
-        Me.AnzZeichen = AnzZeichen
-        Me.Icon = Icon
-        Me.TypeWert = TypeWert
-        Me.Werte = Werte
-        Me.Index = Index
     End Sub
 End Class

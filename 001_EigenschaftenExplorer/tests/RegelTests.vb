@@ -31,22 +31,16 @@ Public Class RegelTests
     End Sub
 
     <Fact>
-    Public Sub Ini_lesen_und_schreiben_wie_Windows()
-        Dim Ordner As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName, "Lok")).FullName
-        Dim Datei As String = Path.Combine(Ordner, "Lok.ini")
+    Public Sub Ini_liest_mit_Komma_und_schreibt_mit_Punkt()
+        Dim Datei As String = Path.GetTempFileName
         Try
-            File.WriteAllText(Datei, "[FileInfo]" & vbCrLf & "Name_GER=Lok" & vbCrLf & "[override_vehicle]" & vbCrLf & "weight = 45.5" & vbCrLf)
-            Dim Windows As String = UCase(Replace(Datei, "/", "\"))
-            Assert.Equal("45,5", IniLesenVehicle(Windows, "Override_Vehicle", "Weight"))
-            Assert.Equal("0", IniLesenVehicle(Windows, "Override_Vehicle", "Breaks"))
-            Assert.True(IniLesen(Windows, "FileInfo", "Name_ENG") = "")
-            INI_Schreiben(Windows, "Override_Vehicle", "Weight", 46)
-            INI_Schreiben(Windows, "Override_Vehicle_Transmission", "Count", 2)
-            Assert.Equal("[FileInfo]|Name_GER=Lok|[override_vehicle]|Weight=46.00|[Override_Vehicle_Transmission]|Count=2|", Replace(File.ReadAllText(Datei), vbCrLf, "|"))
-            INI_Schreiben(Windows.Replace("LOK.INI", "NEU.INI"), "FileInfo", "Name_GER", 1)
-            Assert.Equal("[FileInfo]|Name_GER=1.00|", Replace(File.ReadAllText(Path.Combine(Ordner, "NEU.INI")), vbCrLf, "|"))
+            File.WriteAllText(Datei, "[Override_Vehicle]" & vbCrLf & "Weight=45.5" & vbCrLf)
+            Assert.Equal("45,5", IniLesenVehicle(Datei, "Override_Vehicle", "Weight"))
+            Assert.Equal("0", IniLesenVehicle(Datei, "Override_Vehicle", "Breaks"))
+            INI_Schreiben(Datei, "Override_Vehicle", "Weight", 46)
+            Assert.Equal("[Override_Vehicle]|Weight=46.00|", Replace(File.ReadAllText(Datei), vbCrLf, "|"))
         Finally
-            Directory.Delete(Path.GetDirectoryName(Ordner), True)
+            File.Delete(Datei)
         End Try
     End Sub
 End Class

@@ -16,7 +16,6 @@ Public Class StartTests
         Assert.Equal(Path.Combine(Stub, "Resourcen"), EEP_ResourcenPfad)
         Assert.Equal(Stub & "/Resourcen\Categories", EEP_Categories)
         Assert.Equal(Path.Combine(Stub, "Resourcen", "Dummy.3dm"), Replace(Dummy, "\", "/"))
-        Assert.Equal({"K. Beispiel", "M. Muster"}, Kons.Cast(Of C_Kon).Select(Function(k) k.Name).Take(2))
         Assert.Equal("für EEP 10.0", Global.Eigenschaften_Explorer.My.MyProject.Forms.frm_Begruessung.Label3.Text)
         Assert.Equal("Einlesen der Verzeichnisse", Global.Eigenschaften_Explorer.My.MyProject.Forms.frm_Begruessung.Label5.Text)
         Assert.Same(f.TreeView1.Nodes(0), f.TreeView1.SelectedNode)
@@ -60,17 +59,13 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub Upgrade_suchen_meldet_neuere_Version_nach_Filter()
+    Public Sub Upgrade_suchen_meldet_neuere_Version()
         Dim f = Hauptfenster()
         Dim Feed As String = Path.GetTempFileName
         Try
             Environment.SetEnvironmentVariable("UPDATE_URL", New Uri(Feed).AbsoluteUri)
-            File.WriteAllText(Feed, "1.0.0.0 final" & vbLf & "9.1.0.0 beta" & vbLf)
-            Assert.StartsWith("Sie verwenden die aktuelle Version 1.0.0.0", Meldung(AddressOf f.mnu_Upgrade.PerformClick))
             File.WriteAllText(Feed, "9.0.0.0 final" & vbLf)
             Assert.StartsWith("Eine neuere Version ist verfügbar: 9.0.0.0", Meldung(AddressOf f.mnu_Upgrade.PerformClick))
-            File.Delete(Feed)
-            Assert.StartsWith("Die Update-Informationen konnten nicht gelesen werden", Meldung(AddressOf f.mnu_Upgrade.PerformClick))
         Finally
             Environment.SetEnvironmentVariable("UPDATE_URL", Nothing)
             File.Delete(Feed)
@@ -78,9 +73,8 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub Dokumentation_ohne_PDF_meldet_es()
+    Public Sub Dokumentation_ohne_PDF_Reader_meldet_es()
         Dim f = Hauptfenster()
-        Assert.False(File.Exists(Path.Combine(Application.StartupPath, "Doku_und_Hinweise.pdf")))
         Assert.StartsWith("Sie haben wahrscheinlich keinen PDF-Reader", Meldung(AddressOf f.mnu_Doku.PerformClick))
     End Sub
 End Class

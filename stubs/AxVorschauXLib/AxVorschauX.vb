@@ -3,7 +3,8 @@
 ' Control: it draws a placeholder with the model's file name and hands every call on to an object
 ' that implements VorschauXLib._DVorschauX (part 002), here the class Modellwerte below.
 '
-' Modellwerte answers the vehicle queries from the model file named in FileName, read as plain
+' Modellwerte reads the model file when FileName is set, as the control does, and answers the
+' vehicle queries from what it read, even when the file has since been moved. The file is plain
 ' text of this stand-in's own: one "name = value" a line, the names being those of the
 ' parameters of GetVehicleInfo, GetVehicleEngineInfo and GetVehicleTransmissionInfo (fWeight,
 ' fMaxBreaks, fBreaks, fFrontBumper, fBackBumper, fPower, fRatioU1, fRatioU2, fRatioU3, Skid,
@@ -95,11 +96,21 @@ Namespace Global.AxVorschauXLib
     Friend Class Modellwerte
         Implements _DVorschauX
 
-        Public FileName As String = ""
+        Private _FileName As String = ""
+        Private Gelesen As Dictionary(Of String, Single)
+
+        Public Property FileName As String
+            Get
+                Return _FileName
+            End Get
+            Set(value As String)
+                _FileName = value
+                Gelesen = Lesen(Replace(value & "", "\", "/"))
+            End Set
+        End Property
 
         ' Reads the model file; Nothing when it cannot be read.
-        Private Function Werte() As Dictionary(Of String, Single)
-            Dim Datei As String = Replace(FileName & "", "\", "/")
+        Private Shared Function Lesen(Datei As String) As Dictionary(Of String, Single)
             If Not File.Exists(Datei) Then Return Nothing
             Dim Ergebnis As New Dictionary(Of String, Single)(StringComparer.OrdinalIgnoreCase)
             For Each Zeile As String In File.ReadAllLines(Datei)
@@ -118,21 +129,21 @@ Namespace Global.AxVorschauXLib
         End Function
 
         Public Function GetVehicleInfo(ByRef fWeight As Single, ByRef fMaxBreaks As Single, ByRef fBreaks As Single, ByRef fFrontBumper As Single, ByRef fBackBumper As Single) As Integer Implements _DVorschauX.GetVehicleInfo
-            Dim w = Werte()
+            Dim w = Gelesen
             fWeight = Wert(w, "fWeight") : fMaxBreaks = Wert(w, "fMaxBreaks") : fBreaks = Wert(w, "fBreaks")
             fFrontBumper = Wert(w, "fFrontBumper") : fBackBumper = Wert(w, "fBackBumper")
             Return If(w Is Nothing, 0, 1)
         End Function
 
         Public Function GetVehicleEngineInfo(ByRef fPower As Single, ByRef fRatioU1 As Single, ByRef fRatioU2 As Single, ByRef fRatioU3 As Single, ByRef Skid As Integer) As Integer Implements _DVorschauX.GetVehicleEngineInfo
-            Dim w = Werte()
+            Dim w = Gelesen
             fPower = Wert(w, "fPower") : fRatioU1 = Wert(w, "fRatioU1") : fRatioU2 = Wert(w, "fRatioU2") : fRatioU3 = Wert(w, "fRatioU3")
             Skid = CInt(Wert(w, "Skid"))
             Return If(w Is Nothing, 0, 1)
         End Function
 
         Public Function GetVehicleTransmissionInfo(ByRef iGearCnt As Integer, ByRef fWheelRadius As Single, ByRef fGear1 As Single, ByRef fGear2 As Single, ByRef fGear3 As Single, ByRef fGear4 As Single, ByRef fGear5 As Single, ByRef fGear6 As Single, ByRef fGear7 As Single, ByRef fGear8 As Single, ByRef fGear9 As Single, ByRef fGear10 As Single) As Integer Implements _DVorschauX.GetVehicleTransmissionInfo
-            Dim w = Werte()
+            Dim w = Gelesen
             iGearCnt = CInt(Wert(w, "iGearCnt")) : fWheelRadius = Wert(w, "fWheelRadius")
             fGear1 = Wert(w, "fGear1") : fGear2 = Wert(w, "fGear2") : fGear3 = Wert(w, "fGear3") : fGear4 = Wert(w, "fGear4") : fGear5 = Wert(w, "fGear5")
             fGear6 = Wert(w, "fGear6") : fGear7 = Wert(w, "fGear7") : fGear8 = Wert(w, "fGear8") : fGear9 = Wert(w, "fGear9") : fGear10 = Wert(w, "fGear10")

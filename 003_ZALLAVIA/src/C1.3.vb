@@ -155,7 +155,7 @@ Partial Public Class C1
         Dim DateiName As String = Nothing
         Dim SigFktFeldErzeugt As Boolean
         Dim SigFktFeld As Boolean
-        Dim StaZi_SuchInd As Byte
+        Dim StaZi_SuchInd As Short
         Dim Signal_Id As Short
         Dim TextZeile As String = Nothing
         Dim X_Ind As Byte

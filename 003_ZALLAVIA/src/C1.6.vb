@@ -481,6 +481,9 @@ Partial Public Class C1
         Dim DiPla_Ind As Byte
         Dim w As String
 
+        ' The plan's bounds are set even when the save stops below: step 3 reads them.
+        Call C1.P90_LowUndHighVerwendungFeststellen()
+
         ' Comparing a String with Nothing is also true for "". An unset or empty plant name
         ' therefore stops here with E-G00-P1300 and KzAbbruch set, before any directory or file is
         ' touched.
@@ -498,8 +501,6 @@ Partial Public Class C1
         Else
             My.Computer.FileSystem.CreateDirectory(Pfad_PlanEx & "Anlagen_ZALLAVIA")
         End If
-
-        Call C1.P90_LowUndHighVerwendungFeststellen()
 
         '**********************************************************************
         '* Daten der TELLAVEL.prj schreiben

@@ -125,7 +125,7 @@ TELLAVELGefunden:
 		' fields.
 		Dim Weg_Nord, Weg_Mitte, Weg_Süd As Boolean
 		Dim StrX, StrY, StrW As Short
-		Dim i, j, k As Byte
+		Dim i, j, k As Short
 		'-----------------------------------------------------
 		
 		Dim Dateiname As String

@@ -52,9 +52,10 @@ Partial Public Class Form7
         Dim Funktion As Char
         Dim i, j As Byte
         Dim KnotStop As Char
-        ' Usage counts start over for every pass.
+        ' Usage counts and the nodes of the switch routes start over for every pass.
         ReDim TELLAVEL_Knoten_AnzVerwend(0)
         TELLAVEL_Knoten_AnzVerwend_Dim = 0
+        ReDim TELLAVEL_WeiStra_Knoten(255, TELLAVEL_WeiStra_Knoten_Dim)
 
         Dim t As Byte = 0
         Dim wx As Short
@@ -75,7 +76,7 @@ Partial Public Class Form7
         Dim KnotenNr As Short
 
         '*** Weichensymbol für ersten Weg feststellen ***
-        Do Until t > TELLAVEL_WeiStra_Ind - 1 Or TELLAVEL_WeiStep_X(wx + 1) = 255
+        Do Until t > TELLAVEL_WeiStra_Ind - 1 OrElse TELLAVEL_WeiStep_X(wx + 1) = 255
             wx = TELLAVEL_WeiStra_ErstStep(t)
             TELLAVEL_WeiStra_Knoten_Ind = 0
 

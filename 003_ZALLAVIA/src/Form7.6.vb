@@ -27,7 +27,7 @@ Partial Public Class Form7
 
         'Weichen pro Sperrbereich merken
         'letztes Element erreicht ?
-        Do Until (i > C1.TELLAVEL_WeiStra_Ind - 1 Or C1.TELLAVEL_WeiStep_X(Zeile + 1) = 255)
+        Do Until (i > C1.TELLAVEL_WeiStra_Ind - 1 OrElse C1.TELLAVEL_WeiStep_X(Zeile + 1) = 255)
 
             'unbenutzten Sperrbereich ueberspringen
             If C1.TELLAVEL_WeiStra_Start(i) <> 255 Then
@@ -481,7 +481,7 @@ Partial Public Class Form7
         i = 0
 
         'letztes Element gefunden ?
-        Do Until (i > C1.TELLAVEL_WeiStra_Ind - 1 Or C1.TELLAVEL_WeiStep_X(Zeile + 1) = 255)
+        Do Until (i > C1.TELLAVEL_WeiStra_Ind - 1 OrElse C1.TELLAVEL_WeiStep_X(Zeile + 1) = 255)
 
             'unbenutzten Sperrbereich ueberspringen
             If C1.TELLAVEL_WeiStra_Start(i) <> 255 Then

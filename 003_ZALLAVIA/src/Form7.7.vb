@@ -26,6 +26,9 @@ Partial Public Class Form7
         Dim KomNrZaehlerZieleStart, GSMSAnfangNr As Byte
         Dim ZielStartTyp, ZielStartMerkSignal, ZielZaehlerStartGrenze As Boolean
         With Me
+            ' With the grid size at 0, the first row call below lays out the whole grid anew, so no
+            ' cell of an earlier run in this session is left.
+            StreuStreck_Dim = 0
             SteuStr_X_High = 1
             SteuStr_Y_High = 1
             StX = 0

@@ -15,8 +15,8 @@ Public Class Schritt3Tests
     Private Shared Fenster As Form
     Private Shared Bild As Image
 
-    Private Shared Sub Plan(ByVal OhneGleis As Boolean)
-        Dim Zellen(,) As Integer = {{1, 1, 12}, {2, 1, 0}, {3, 1, 4}, {4, 1, 0}, {5, 1, 12}, {4, 0, 1}, {5, 0, 12}}
+    Private Shared Sub Plan(ByVal OhneGleis As Boolean, Optional ByVal OhneSignal As Boolean = False)
+        Dim Zellen(,) As Integer = If(OhneSignal, {{1, 1, 0}, {2, 1, 4}, {3, 1, 0}}, {{1, 1, 12}, {2, 1, 0}, {3, 1, 4}, {4, 1, 0}, {5, 1, 12}, {4, 0, 1}, {5, 0, 12}})
         Dim i, x, y As Integer
         For x = 0 To 100
             For y = 0 To 100
@@ -164,6 +164,29 @@ Public Class Schritt3Tests
 
         Assert.Empty(Meldungen)
         Assert.Equal(Erste, Kontakte())
+    End Sub
+
+    <Fact>
+    Public Sub Schritt3_ohne_Signal_nach_Speichern_ohne_Namen()
+        ' First a run on the plan with signals in the same session: its control route grid must not remain.
+        Umgebung.Starten().Dispose()
+        Fenster = Form0.FormSchritt3
+        Plan(False)
+        Bedienen(Sub() Fenster.ShowDialog(), "Button1", "Button4", "Button3")
+        Plan(False, True)
+        ' A new program's grid bounds: the save that Form0 calls before step 3 sets them, and it
+        ' stops before writing when the plan has no name.
+        C1.Glx_Low = 100 : C1.Glx_High = 0 : C1.Gly_Low = 100 : C1.Gly_High = 0
+        C1.TELLAVEL_Anlage = Nothing
+        Umgebung.Antworten(Sub() C1.P13_TELLAVELPlanTabelleSpeichern("O"))
+        Assert.Equal({"E-G00-P1300"}, Umgebung.Meldungen)
+        Bedienen(Sub() Fenster.ShowDialog(), "Button1", "Button3")
+
+        Assert.Empty(Meldungen)
+        Assert.Equal({"Start-/Ziel-Gleise", "------------------", "                     ", "Mögliche Verbindungen", "---------------------"},
+                     File.ReadAllLines(C1.Pfad_PlanEx & "Anlagen_ZALLAVIA\.info"))
+        Assert.Equal(0, CInt(C1.RC))
+        Assert.False(Fenster.Visible)
     End Sub
 
     <Fact>

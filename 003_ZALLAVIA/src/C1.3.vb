@@ -76,8 +76,7 @@ Partial Public Class C1
         End If
 
         ' The reader is looked up only when no path is known yet: blank, Nothing (Len gives 0) or
-        ' the placeholder "PathReader". PathReader of the parameter file counts as known.
-        P44_ParameterLesen(KzFehler)
+        ' the placeholder "PathReader".
         If Len(RTrim(Pfad_PDF)) <> 0 And Pfad_PDF <> "PathReader" Then
 
         Else

@@ -17,8 +17,7 @@ Public Class HandbuchTests
         File.WriteAllText(Parameter, Vorher.Replace("PathReader=C:\Programme\Adobe\Reader 10.0\Reader\AcroRd32.exe", "PathReader=" & Leser))
         Try
             Haupt = Umgebung.Starten()
-            ' The reader named in Parameter_310.txt counts at the start as well.
-            Assert.Empty(Umgebung.Meldungen)
+            Assert.Equal({"E-G01-P9300"}, Umgebung.Meldungen)
             Umgebung.Antworten(Sub() Umgebung.Klicken(Haupt, "HandbuchToolStripMenuItem"))
             Assert.Empty(Umgebung.Meldungen)
             For i As Integer = 1 To 100

@@ -142,7 +142,7 @@ Public Class Form0
     Private Sub PictureBox5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox5.Click
         Pgm_Funktion = "U"
         P10_EditFunktion()
-        If KzFehler Then  'Fehlersituation
+        If KzAbbruch Or KzFehler Then  'Abbruch durch den Anwender oder Fehlersituation
             P99_ProgrammEnde()
         End If
     End Sub
@@ -173,7 +173,7 @@ Public Class Form0
     Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
         Pgm_Funktion = "U"  ' TELLAVEL Speichern unter
         P10_EditFunktion()
-        If KzFehler Then  'Fehlersituation
+        If KzAbbruch Or KzFehler Then  'Abbruch durch den Anwender oder Fehlersituation
             P99_ProgrammEnde()
         End If
     End Sub

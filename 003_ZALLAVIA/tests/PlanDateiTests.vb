@@ -157,21 +157,21 @@ Public Class PlanDateiTests
     End Sub
 
     <Fact>
-    Public Sub Speichern_unter_schreibt_unter_dem_neuen_Namen_Abbrechen_laesst_alles()
+    Public Sub Speichern_unter_schreibt_unter_dem_neuen_Namen_Abbrechen_beendet_das_Programm()
         Dim Plan As String = PlanAnlegen()
         Dim Haupt As Form0 = Umgebung.Starten()
         Try
             C1.TELLAVEL_Anlage = "Plan"
-            Umgebung.Antworten(Sub() Umgebung.Klicken(Haupt, "ToolStripMenuItem6"), "X")
-            Assert.Empty(Umgebung.Meldungen)
-            Assert.Equal("Plan", C1.TELLAVEL_Anlage)
-            Assert.False(File.Exists(Plan.Replace("Plan", "Kopie") & ".prx"))
-            Assert.True(Haupt.Visible)
             Umgebung.Antworten(Sub() Umgebung.Klicken(Haupt, "ToolStripMenuItem6"), "Kopie")
             Assert.Equal({"H-G00-P1301"}, Umgebung.Meldungen)
             Assert.Equal("Kopie", C1.TELLAVEL_Anlage)
             Assert.Equal(Geschrieben(Tellavel, "Kopie"), File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Plan), "Kopie.tellavel")))
             Assert.Equal(Geschrieben(Prx, "Kopie"), File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Plan), "Kopie.prx")))
+            ' The plan was just read again, so there is nothing unsaved to ask about.
+            Umgebung.Antworten(Sub() Umgebung.Klicken(Haupt, "ToolStripMenuItem6"), "X")
+            Assert.Empty(Umgebung.Meldungen)
+            Assert.Equal("Kopie", C1.TELLAVEL_Anlage)
+            Assert.True(Haupt.IsDisposed)
         Finally
             Haupt.Dispose()
         End Try

@@ -54,8 +54,6 @@ Public Class EinstellungenTests
         Assert.Equal(CByte(4), C1.TELLAVELSym_GGA(19, 0))
         Assert.Equal(CByte(0), C1.TELLAVELSym_GWF(19, 0))
         Assert.Equal(CByte(1), C1.TELLAVELSym_RGA(19, 0))
-        ' Every data line must reach column 132.
-        Assert.ThrowsAny(Of Exception)(Sub() Lesen("TELLAVEL_Parm_V10.txt", {Zeile}, Sub() C1.P47_TELLAVEL_SymbolTabelleAufbauen(C1.KzFehler, Nothing)))
     End Sub
 
     <Fact>

@@ -162,6 +162,7 @@ Partial Public Class C1
         Dim st As String = Nothing
 
         StaZi_Ind = 0
+        StaZi_Gleis_X(0) = 255                                                  ' Ende-Kennung, solange kein Gleis eingetragen ist
         KzFehler = False
 
         For Y_Ind = Gly_Low To Gly_High                                         ' über alle Gleis-Zeilen

@@ -16,7 +16,7 @@ Public Class Schritt3Tests
     Private Shared Bild As Image
 
     Private Shared Sub Plan(ByVal OhneGleis As Boolean, Optional ByVal OhneSignal As Boolean = False)
-        Dim Zellen(,) As Integer = If(OhneSignal, {{1, 1, 0}, {2, 1, 4}, {3, 1, 0}}, {{1, 1, 12}, {2, 1, 0}, {3, 1, 4}, {4, 1, 0}, {5, 1, 12}, {4, 0, 1}, {5, 0, 12}})
+        Dim Zellen(,) As Integer = If(OhneSignal, {{4, 1, 0}, {5, 1, 4}, {6, 1, 0}, {6, 0, 1}}, {{1, 1, 12}, {2, 1, 0}, {3, 1, 4}, {4, 1, 0}, {5, 1, 12}, {4, 0, 1}, {5, 0, 12}})
         Dim i, x, y As Integer
         For x = 0 To 100
             For y = 0 To 100
@@ -168,7 +168,8 @@ Public Class Schritt3Tests
 
     <Fact>
     Public Sub Schritt3_ohne_Signal_nach_Speichern_ohne_Namen()
-        ' First a run on the plan with signals in the same session: its control route grid must not remain.
+        ' First a run on the plan with signals in the same session: its control route grid must not remain,
+        ' nor its first signal at (5,0), a free cell of the second plan.
         Umgebung.Starten().Dispose()
         Fenster = Form0.FormSchritt3
         Plan(False)

@@ -429,7 +429,8 @@ Module Module1
                         If dd.Length > 1 And Not dd(1) = "" Then
                             w = 0
 
-                            For Each Eintrag As Object In dd
+                            For x = 0 To dd.Count - 2
+                                Dim Eintrag As Object = dd(x)
                                 If Not Eintrag = "" Then
 
                                     If w <> 0 Then   'NICHTS oder leer
@@ -483,7 +484,8 @@ Module Module1
                         If dd.Length > 1 And Not dd(1) = "" Then
                             ia = 0
 
-                            For Each Eintrag As Object In dd
+                            For x = 0 To dd.Count - 2
+                                Dim Eintrag As Object = dd(x)
                                 If Not Eintrag = "" Then
                                     If ia <> 0 Then   'NICHTS oder leer
                                         Ebene_5 = Eintrag
@@ -518,7 +520,8 @@ Module Module1
 
 
                         z = 0
-                        For Each Eintrag As Object In dd
+                        For x = 0 To dd.Count - 2
+                            Dim Eintrag As Object = dd(x)
 
                             ' ** Wassergüter und Signale **
 

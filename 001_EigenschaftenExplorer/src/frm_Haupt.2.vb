@@ -83,7 +83,7 @@ Partial Public Class frm_Haupt
         BasisSchluessel = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64)
         ' CreateSubKey opens the key if it exists and creates it otherwise, always in the 64-bit
         ' view.
-        BasisSchluessel.CreateSubKey("Software\PEx", RegistryKeyPermissionCheck.ReadWriteSubTree)
+        BasisSchluessel.CreateSubKey("Software\PEx", RegistryKeyPermissionCheck.ReadWriteSubTree).Close()
 
 
         ' This lets the splash label repaint before the long read.
@@ -198,6 +198,8 @@ Partial Public Class frm_Haupt
                 Dim imgIdx As Integer = 0
                 Dim Connection As New SQLiteConnection
                 Dim SQLCommand As New SQLiteCommand
+                Dim Reader As SQLiteDataReader = Nothing
+                Try
 
                 Connection.ConnectionString = "Data Source=" & EEP_Categories & "\Models.db;Version = 3; useutf16encoding = True"
                 Connection.Open()
@@ -212,7 +214,7 @@ Partial Public Class frm_Haupt
                 SQLCommand.Parameters.AddWithValue("@dwGrp", dwGrpStart)
 
                 'nach dem Ausführen müssen Daten verfügbar sein
-                Dim Reader As SQLiteDataReader = SQLCommand.ExecuteReader
+                Reader = SQLCommand.ExecuteReader
 
                 Dim LW As Integer = ListView1.Width
                 Dim LW2 As Integer = LW - 420
@@ -272,6 +274,7 @@ Partial Public Class frm_Haupt
                     Loop
                 End With
 
+                Reader.Close()
                 Connection.Close()
                 SQLCommand.Dispose()
                 Connection.Dispose()
@@ -279,6 +282,11 @@ Partial Public Class frm_Haupt
 
                 ' Only the first matching category is loaded.
                 Exit Sub
+                Finally
+                    If Reader IsNot Nothing Then Reader.Close()
+                    SQLCommand.Dispose()
+                    Connection.Dispose()
+                End Try
             End If
 
             ' Each category that does not match clears the list and resets the preview, so if

@@ -636,6 +636,7 @@ Partial Class frm_Haupt
         Me.Getriebe_Tab.Location = New System.Drawing.Point(4, 23)
         Me.Getriebe_Tab.Name = "Getriebe_Tab"
         Me.Getriebe_Tab.Padding = New System.Windows.Forms.Padding(3)
+        Me.Getriebe_Tab.AutoScroll = True
         Me.Getriebe_Tab.Size = New System.Drawing.Size(513, 454)
         Me.Getriebe_Tab.TabIndex = 2
         Me.Getriebe_Tab.Text = "Getriebe-Eigenschaften"

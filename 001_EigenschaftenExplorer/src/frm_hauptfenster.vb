@@ -349,7 +349,7 @@ Partial Public Class frm_Haupt
             If Directory.Exists(shortPath) Then
                 ' An existing target file is never overwritten. In that case the ".unp" copy stays
                 ' in place and the writes go to the existing file.
-                If File.Exists(DateinameINI) = False Then
+                If File.Exists(DateinameINI) = False AndAlso File.Exists(xDateiINI) Then
                     System.IO.File.Move(xDateiINI, DateinameINI)
                 End If
                 'ganzer Dateiname3DM

@@ -36,6 +36,7 @@ Partial Public Class C1
             ' The unpacked resources are a sibling folder of ResBase, e.g. ResBase "C:\A\Res"
             ' gives Pfad_EEP "C:\A\Res\" and Pfad_EEP_Unp "C:\A\Res.unp\".
             Pfad_EEP_Unp = reg.GetValue("ResBase") & ".unp\"
+            reg.Close()
 
             Pfad_PlanEx = Pfad_EEP & "ZALLAVIA\"
 
@@ -43,12 +44,14 @@ Partial Public Class C1
             reg = reg.OpenSubKey("Software\Trend\EEP 10.00\EEXP", False)            ' EEP Version größer 10
             EEP_V = reg.GetValue("VERSION")                             ' Versionsnummer erzeugen
             EEP_Version = EEP_V.ToString("000000")
+            reg.Close()
         Catch ex As Exception
             Try
                 reg = Registry.LocalMachine
                 reg = reg.OpenSubKey("Software\Wow6432Node\Trend\EEP 10.00\EEXP", False) ' EEP Version größer 10 - 64Bit
                 Pfad_EEP = reg.GetValue("ResBase") & "\"
                 Pfad_EEP_Unp = reg.GetValue("ResBase") & ".unp\"
+                reg.Close()
 
                 Pfad_PlanEx = Pfad_EEP & "ZALLAVIA\"
 
@@ -56,6 +59,7 @@ Partial Public Class C1
                 reg = reg.OpenSubKey("Software\Wow6432Node\Trend\EEP 10.00\EEXP", False) ' EEP Version größer 10 - 64Bit
                 EEP_V = reg.GetValue("VERSION")                             ' Versionsnummer erzeugen
                 EEP_Version = EEP_V.ToString("000000")
+                reg.Close()
             Catch ex1 As Exception
                 ' Only when both registry views fail is this fatal: KzFehler is set and the reader
                 ' path and last layout are not looked up.
@@ -93,6 +97,7 @@ Partial Public Class C1
                         If Asc(Mid(SchlüsselName, k, 1)) <> 34 Then Pfad_PDF = Pfad_PDF & Mid(SchlüsselName, k, 1)
                     Next
                 End If
+                If reg IsNot Nothing Then reg.Close()
             Catch ex As Exception
                 Try
                     reg = Registry.ClassesRoot                              ' --- Acrobat ermitteln - 64Bit
@@ -104,6 +109,7 @@ Partial Public Class C1
                             If Asc(Mid(SchlüsselName, k, 1)) <> 34 Then Pfad_PDF = Pfad_PDF & Mid(SchlüsselName, k, 1)
                         Next
                     End If
+                    If reg IsNot Nothing Then reg.Close()
                 Catch ex1 As Exception
                     ' A missing reader is reported but is not fatal: KzFehler stays False and the
                     ' layout lookup still runs.
@@ -123,11 +129,13 @@ Partial Public Class C1
             reg = Registry.LocalMachine                     ' EEP Version größer 10
             reg = reg.OpenSubKey("Software\Trend\EEP 10.00\EEXP", False)
             EEPAnl_PfadUndName = reg.GetValue("LastAnl")
+            reg.Close()
         Catch ex As Exception
             Try
                 reg = Registry.LocalMachine                 ' EEP Version größer 10 - 64Bit
                 reg = reg.OpenSubKey("Software\Wow6432Node\Trend\EEP 10.00\EEXP", False)
                 EEPAnl_PfadUndName = reg.GetValue("LastAnl")
+                reg.Close()
             Catch ex1 As Exception
                 P98_FehlerBehandlungGrundstellen()                       ' --- Grundstellungen vornehmen
                 Fehl_Art = "E"c

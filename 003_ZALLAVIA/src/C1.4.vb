@@ -445,7 +445,7 @@ ByRef LageNeu As String, ByRef KzErr As Boolean)
                         If B = 0 Then
                             AdrNeu_X = AdrAlt_X - C
                             AdrNeu_Y = AdrAlt_Y
-                            WinkelNeu = Winkel + Kruemm - 360
+                            WinkelNeu = Winkel + Kruemm
                             P08_WinkelKzErmitteln(WinkelNeu, LageNeu)
                             Exit Sub
                         Else
@@ -559,21 +559,21 @@ ByRef LageNeu As String, ByRef KzErr As Boolean)
     ' the next lines.
     P08_WinkelKzErmitteln(WinkelNeu, LageNeu)
     ' L2 is the X extent and B1 is the Y extent of a straight of length Laenge at NormWinkel. At 0
-    ' and 90 the right triangle is degenerate, so Dreieck is not called and both extents take the
-    ' full length.
+    ' and 90 the right triangle is degenerate, so Dreieck is not called and the full length goes
+    ' to the one axis the direction lies on.
     If NormWinkel <> 0 And NormWinkel <> 90 Then
         Dreieck("c", "b", 0, 90 - NormWinkel, 90, 0, 0, Laenge, x, KzErr)
             If KzErr = True Then Exit Sub
         L2 = x
     Else
-        L2 = Laenge
+        If NormWinkel = 0 Then L2 = Laenge Else L2 = 0
     End If
     If NormWinkel <> 0 And NormWinkel <> 90 Then
         Dreieck("c", "a", NormWinkel, 0, 90, 0, 0, Laenge, x, KzErr)
         If KzErr = True Then Exit Sub
         B1 = x
     Else
-        B1 = Laenge
+        If NormWinkel = 90 Then B1 = Laenge Else B1 = 0
     End If
     
     ' This split uses the incoming Lage, not LageNeu. If Lage has no matching first or second

@@ -236,6 +236,7 @@ Partial Public Class C1
         End If
         ' OpenText throws if the file is missing; no existence check precedes it.
         Dim AStreamReader As IO.StreamReader = IO.File.OpenText(DSName)
+        Try
 
         Do While AStreamReader.Peek() > -1
 
@@ -266,7 +267,9 @@ Partial Public Class C1
             End Select
 
         Loop
-        AStreamReader.Close()
+        Finally
+            AStreamReader.Close()
+        End Try
 
         If sTest = True Then
         Else
@@ -354,6 +357,7 @@ Partial Public Class C1
             DSName = Pfad_PlanEx + "Einstellungen\TELLAVEL_Parm_V10.txt"
         End If
         Dim AStreamReader As IO.StreamReader = IO.File.OpenText(DSName)
+        Try
 
         Do While AStreamReader.Peek() > -1
 
@@ -436,7 +440,9 @@ Partial Public Class C1
             End If
 
         Loop
-        AStreamReader.Close()
+        Finally
+            AStreamReader.Close()
+        End Try
 
     End Sub
 

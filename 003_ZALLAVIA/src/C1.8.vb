@@ -114,6 +114,8 @@ Partial Public Class C1
         For Index_2 = Index_1 To Len(EEP_Daten)
             If Asc(Mid(EEP_Daten, Index_2, 1)) > 47 And Asc(Mid(EEP_Daten, Index_2, 1)) < 58 Then
                 EEP_Pkte_x = EEP_Pkte_x & Mid(EEP_Daten, Index_2, 1)
+            ElseIf EEP_Pkte_x <> "" Then
+                Exit For
             End If
         Next
         P86_PunktKommaWandlung(EEP_Pkte_x)

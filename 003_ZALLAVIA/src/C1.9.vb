@@ -130,15 +130,16 @@ Partial Public Class C1
             ' turn.
             If RefreshProcess.ProcessName.StartsWith(ProcessName) Then
                 Dim tmpText As String
-                ' The lookup is by title alone, so it finds a window with that title whichever
-                ' process owns it.
-                RefreshProcessHandle = Win32Api.FindWindow(Nothing, RefreshProcess.MainWindowTitle)
+                ' The handle is taken from the process itself, so only a main window that this
+                ' process owns is used.
+                RefreshProcessHandle = RefreshProcess.MainWindowHandle
                 If Not RefreshProcessHandle.Equals(IntPtr.Zero) Then
                     tmpText = RefreshProcessHandle.ToString
                     Diagnostics.Debug.WriteLine(tmpText)
                     Win32Api.SetForegroundWindow(RefreshProcessHandle)
                 End If
             End If
+            RefreshProcess.Dispose()
         Next
 
     End Sub

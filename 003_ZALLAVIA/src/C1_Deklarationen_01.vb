@@ -149,6 +149,7 @@ Partial Public Class C1
 
         Datei = Pfad_PlanEx & "Einstellungen\Validierung2.txt"
         Reader = System.IO.File.OpenText(Datei)
+        Try
 
         Do While Reader.Peek() > -1
             ' The appended line break makes every line at least two characters longer. It does not
@@ -174,7 +175,9 @@ Partial Public Class C1
             End If
         Loop
 
+        Finally
         Reader.Close()
+        End Try
 
     End Sub
 
@@ -245,7 +248,6 @@ Partial Public Class C1
 
 
         Datei = Pfad_PlanEx & "Einstellungen\Blockparm_WR38.txt"
-        Reader = System.IO.File.OpenText(Datei)
         Reader = System.IO.File.OpenText(Datei)
 
         Do While Reader.Peek() > -1

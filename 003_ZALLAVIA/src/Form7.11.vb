@@ -167,7 +167,7 @@ Partial Public Class Form7
     Private Sub P47_SprungVerknuepfungAusgang(ByVal x As Byte, ByVal y As Byte)
         Dim i16 As Short
 
-        For i16 = 0 To SprArbInd
+        For i16 = 0 To SprArbInd - 1
             ' If several entries share this exit cell, the last match wins.
             If x = SprArbAus_X(i16) And y = SprArbAus_Y(i16) Then
                 VerbEnd_ID = SteuStreck_WSGleisNr(SprArbEin_X(i16), SprArbEin_Y(i16))
@@ -180,7 +180,7 @@ Partial Public Class Form7
     Private Sub P48_SprungVerknuepfungEingang(ByVal x As Byte, ByVal y As Byte)
         Dim i16 As Short
 
-        For i16 = 0 To SprArbInd
+        For i16 = 0 To SprArbInd - 1
             ' If several entries share this entry cell, the last match wins.
             If x = SprArbEin_X(i16) And y = SprArbEin_Y(i16) Then
                 VerbAnf_ID = SteuStreck_WSGleisNr(SprArbAus_X(i16), SprArbAus_Y(i16))
@@ -325,6 +325,7 @@ Partial Public Class Form7
         System.IO.Directory.CreateDirectory(pfad)
 
         fs = New System.IO.FileStream(pfad & "\" & C1.GlAnl_Name & "_STA" & ".bl11", System.IO.FileMode.Create)
+        Try
         Datei = New System.IO.BinaryWriter(fs)
 
         '00000BLK;
@@ -376,7 +377,9 @@ Partial Public Class Form7
         Next y
 
         fs.Flush()
-        fs.Close()
+        Finally
+            fs.Close()
+        End Try
 
     End Sub
 

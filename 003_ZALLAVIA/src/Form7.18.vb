@@ -453,7 +453,7 @@ ExitLoop:
 		Kon_ZielTyp = "M"
 		Kon_Typ = "B"
 		Kon_ZielNr = SigLfdNr
-		Kon_ZielAdresse = TELLAVEL_GleisNr(StaZi_TELLAVEL_Start(StartGl))
+		Kon_ZielAdresse = TELLAVEL_GleisNr(GlAnl_TELLAVEL_Symbol(Step_Y, TELLAVEL_WeiStep_Y(ind - 1)))
 		Kon_KontaktAdresseTyp = "M"
 		Kon_KontaktAdresse = KOGleisNr
 		Kon_AdrInGleis = 1 'Funktion = Status

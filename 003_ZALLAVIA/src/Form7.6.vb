@@ -487,9 +487,10 @@ Partial Public Class Form7
             If C1.TELLAVEL_WeiStra_Start(i) <> 255 Then
 
                 Zeile = C1.TELLAVEL_WeiStra_ErstStep(i)
+                TELLAVEL_WeiStra_PassZie_Ind = 0
 
                 Do Until (C1.TELLAVEL_WeiStep_X(Zeile) = 128 Or
-                            C1.TELLAVEL_WeiStra_Start(i) = 255)
+                            C1.TELLAVEL_WeiStep_X(Zeile) = 255)
 
                     Ziel_Gleis_X = C1.TELLAVEL_WeiStep_X(Zeile)
                     Ziel_Gleis_Y = C1.TELLAVEL_WeiStep_Y(Zeile)

@@ -434,11 +434,11 @@ Partial Public Class Form7
 
 
         SteuStreck_Symbol(StX + 3, StY) = 0
-        SteuStreck_Ausrichtung(StX + 3, StY + 1) = 0
+        SteuStreck_Ausrichtung(StX + 3, StY) = 0
         SteuStreck_Symbol(StX + 4, StY) = 0
-        SteuStreck_Ausrichtung(StX + 4, StY + 1) = 0
+        SteuStreck_Ausrichtung(StX + 4, StY) = 0
         SteuStreck_Symbol(StX + 5, StY) = 5
-        SteuStreck_Ausrichtung(StX + 5, StY + 1) = 1
+        SteuStreck_Ausrichtung(StX + 5, StY) = 1
 
 
     End Sub

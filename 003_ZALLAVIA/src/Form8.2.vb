@@ -60,6 +60,7 @@ Partial Public Class Form8
         ' name.
         Dim writer As New System.Xml.XmlTextWriter((Pfad_PlanEx & "TempFile\PlxTemp1.Xml"), XMLCodeAuswahl)
 
+        Try
         ' No resolver, so external DTDs and entities are not fetched while reading.
         reader.XmlResolver = Nothing
         KzLeer = reader.IsEmptyElement
@@ -100,6 +101,9 @@ Partial Public Class Form8
                             For k = 0 To (Xml_Index - 1) : Select Case Xml_NodeType(k)
                                     Case 1      ' StartElement
                                         writer.WriteStartElement(Xml_Name(k))
+                                        If Xml_NodeType(k + 1) <> 2 And Xml_KzLeer(k) Then
+                                            writer.WriteEndElement()     ' leeres Element ohne Attribute sofort schließen
+                                        End If
                                     Case 2      ' Aattribute
                                         writer.WriteAttributeString(Xml_Name(k), Xml_Value(k))
                                         ' Looks one slot ahead to find the last attribute of an
@@ -204,8 +208,10 @@ Partial Public Class Form8
             End Select
         Loop
 
-        reader.Close()
-        writer.Close()
+        Finally
+            reader.Close()
+            writer.Close()
+        End Try
     End Sub
 
 
@@ -437,18 +443,20 @@ Partial Public Class Form8
         Next i
 
         File = ""                                    ' EEP-Dateiname ermitteln
-        ' Inserts "_TELLAVEL" before every dot of the path, e.g. "Anlage.anl" -> "Anlage_TELLAVEL.anl". Dots
-        ' in folder names get it too.
+        ' Inserts "_TELLAVEL" before every dot of the file name, e.g. "Anlage.anl" -> "Anlage_TELLAVEL.anl". Dots
+        ' in folder names are left as they are.
         AnzahlStellen = Len(EEPAnl_PfadUndName)
+        Dim NamePos As Long = Math.Max(InStrRev(EEPAnl_PfadUndName, "\"), InStrRev(EEPAnl_PfadUndName, "/"))
 
         For i = 1 To AnzahlStellen
-            If Mid$(EEPAnl_PfadUndName, i, 1) = "." Then
+            If i > NamePos And Mid$(EEPAnl_PfadUndName, i, 1) = "." Then
                 File = File & "_TELLAVEL"
             End If
             File = File & Mid$(EEPAnl_PfadUndName, i, 1)
         Next i
 
         reader = New System.Xml.XmlTextReader(File)   ' EEP-Anlagendatei einlesen
+        Try
         reader.XmlResolver = Nothing
         Do While reader.Read  ' Lies Elemente des Schienenplans
             z = reader.NodeType
@@ -500,7 +508,9 @@ Partial Public Class Form8
                 End While
             End If
         Loop
-        reader.Close()    ' Datei schließen
+        Finally
+            reader.Close()    ' Datei schließen
+        End Try
 
         KzFehler = False
         ' Slot 0 is not checked. The loop stops at the first error, so at most one mismatch is
@@ -602,10 +612,10 @@ Partial Public Class Form8
             End If
         Next j
 
-        ' Multiplying the string by -1 makes VB convert it using the current culture, hence the
-        ' comma replacement above. Example with a comma culture: "-2505.3" -> "-2505,3" -> 2505.3
+        ' The id is read with the invariant culture, the comma being turned back into a dot.
+        ' Example: "-2505.3" -> "-2505,3" -> 2505.3
         ' * 10 = 25053.
-        GleisId = Convert.ToSingle(Plx_GleisId * -1) * 10
+        GleisId = Convert.ToSingle(Double.Parse(Plx_GleisId.Replace(",", "."), Globalization.CultureInfo.InvariantCulture) * -1) * 10
 
         ' Below 20001: minus 1000, circuit G. Below 50001: minus 20000, circuit M. Below 60001:
         ' minus 50000, circuit A. Above: minus 60000, circuit B. Continuing the example, 25053

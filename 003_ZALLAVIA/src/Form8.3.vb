@@ -92,15 +92,14 @@ Partial Public Class Form8
         Kz_Verbindung = False
         Kz_5323 = False
         Kz_Kontaktziel = False
+        Dim PlxReader As XmlTextReader = Nothing
+        Dim PlxWriter As XmlTextWriter = Nothing
         Try
             ' Brings the location to five characters, e.g. "12" becomes "VK012" and "VK1" becomes
             ' "VK100".
             If Len(C1.EEPSignale_VkOrt) = 2 Then C1.EEPSignale_VkOrt = "VK0" & Trim(C1.EEPSignale_VkOrt)
             If Len(Trim(C1.EEPSignale_VkOrt)) = 3 Then C1.EEPSignale_VkOrt = Trim(C1.EEPSignale_VkOrt) & "00"
 
-
-            Dim PlxReader As XmlTextReader
-            Dim PlxWriter As XmlTextWriter
 
             PlxReader = New XmlTextReader(C1.Pfad_PlanEx & "TempFile\PlxTemp2.Xml")
             ' No external DTD or entity is resolved while reading.
@@ -277,6 +276,8 @@ EndeLoop:
             PlxWriter.Close()
 
         Catch
+            If PlxReader IsNot Nothing Then PlxReader.Close()
+            If PlxWriter IsNot Nothing Then PlxWriter.Close()
             ' Any exception ends the run. The error is reported and RC set to 9 only while
             ' HoechsteZugID is 0.
             If HoechsteZugID = 0 Then
@@ -338,6 +339,7 @@ EndeLoop:
         Dim PlxReader As New XmlTextReader(C1.Pfad_PlanEx & "TempFile\PlxTemp3.Xml")
         PlxReader.XmlResolver = Nothing
         Dim PlxWriter As New XmlTextWriter(C1.Pfad_PlanEx & "TempFile\PlxTemp4.Xml", XmlEncod)
+        Try
         ReaderLeerKz = PlxReader.IsEmptyElement
         AnzReads = 0
         PlxWriter.WriteStartDocument()
@@ -417,7 +419,7 @@ EndeLoop:
                                 XmlVerbi_Name(XmlVerbi_Index) = PlxReader.Name
                                 XmlVerbi_Value(XmlVerbi_Index) = PlxReader.Value
                                 XmlVerbi_KzLeer(XmlVerbi_Index) = ReaderLeerKz
-                                P13_NaechsterTabellenPlatz(XmlVerbi_Index, Xml_Dim)
+                                P33_NaechsterTabellenPlatz(XmlVerbi_Index, XmlVerbi_Dim)
                                 If PlxReader.MoveToFirstAttribute Then
                                     Do
                                         XmlVerbi_NodeType(XmlVerbi_Index) = PlxReader.NodeType
@@ -469,8 +471,9 @@ EndeLoop:
                         If Not Kz_Verbindung Then
                             PlxWriter.WriteStartElement(PlxReader.Name)
                             ' The collection's own attributes are not copied. It is written with
-                            ' exactly one panel entry carrying NextKollId and the world bounds,
-                            ' and is closed right away.
+                            ' a first panel entry carrying NextKollId and the world bounds. An
+                            ' empty collection is closed right away; a filled one stays open, so
+                            ' its entries are copied into it and its own end tag closes it.
                             If PlxReader.Name = "Gleisbildstellpultsammlung" Then
                                 PlxWriter.WriteStartElement("Gleisbildstellpult")
                                 PlxWriter.WriteAttributeString("kollektorID", NextKollId.ToString)
@@ -479,7 +482,7 @@ EndeLoop:
                                 PlxWriter.WriteAttributeString("right", WeltRight)
                                 PlxWriter.WriteAttributeString("bottom", WeltBottom)
                                 PlxWriter.WriteEndElement()
-                                PlxWriter.WriteEndElement()
+                                If ReaderLeerKz Then PlxWriter.WriteEndElement()
                             Else
                                 If PlxReader.MoveToFirstAttribute Then
                                     Do
@@ -507,8 +510,10 @@ EndeLoop:
                     End If
             End Select
         Loop
+        Finally
         PlxReader.Close()
         PlxWriter.Close()
+        End Try
 
     End Sub
 

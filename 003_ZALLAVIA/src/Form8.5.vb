@@ -651,8 +651,8 @@ Include_Kontakte:
 
         UmkParmValue(9) = SoundNrStr 'Wav File ID für Sound
 
-        ' Here the test is on Tak_BedValue, while P46 still looks up Tak_BedSchaltNr.
-        If Tak_BedValue(x) = 0 Then 'Bedingung EIN
+        ' Here the test is on Tak_BedSchaltNr, the same number that P46 looks up.
+        If Tak_BedSchaltNr(x) = 0 Then 'Bedingung EIN
             UmkParmValue(25) = CStr(0) 'Keine Bedingung
         Else 'Bedingung AUS
             P46_KontaktBedingungAufbereiten(x, TextStatus)

@@ -314,8 +314,10 @@ Partial Public Class Form8
         Dim Encoding As New System.Text.UTF8Encoding()
 
         '           Gleisplan Datei Ausgabe Pfad eröffnen
+        ' As in P19, "_TELLAVEL" goes before every dot of the file name; dots in folder names stay.
+        Dim NamePos As Long = Math.Max(InStrRev(EEPAnl_PfadUndName, "\"), InStrRev(EEPAnl_PfadUndName, "/"))
         For Ind29 = 1 To Len(EEPAnl_PfadUndName)
-            If Mid(EEPAnl_PfadUndName, CInt(Ind29), 1) = "." Then EEPSav_DSN = EEPSav_DSN & "_TELLAVEL"
+            If Ind29 > NamePos And Mid(EEPAnl_PfadUndName, CInt(Ind29), 1) = "." Then EEPSav_DSN = EEPSav_DSN & "_TELLAVEL"
             EEPSav_DSN = EEPSav_DSN & Mid(EEPAnl_PfadUndName, CInt(Ind29), 1)
         Next
 
@@ -353,7 +355,10 @@ Partial Public Class Form8
 
                         For Ind58 = 0 To Xml_Index - 1
                             Select Case Xml_NodeType(Ind58)
-                                Case XmlNodeType.Element : writer5.WriteStartElement(Xml_Name(Ind58))
+                                Case XmlNodeType.Element
+                                    writer5.WriteStartElement(Xml_Name(Ind58))
+                                    If Xml_NodeType(Ind58 + 1) <> XmlNodeType.Attribute And _
+                                         Xml_KzLeer(Ind58) = True Then writer5.WriteEndElement()
                                 Case XmlNodeType.Attribute
                                     writer5.WriteAttributeString(Xml_Name(Ind58), Xml_Value(Ind58))
                                     ' Self-closing elements produce no EndElement node from the

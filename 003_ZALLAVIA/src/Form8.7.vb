@@ -453,6 +453,7 @@ Plx_NeuAnlSchAutoExit:
 		Dim KzSchaltauto As Byte
 		Me.ZugInd = 0
 		
+		Try
 		While FileReader.Read
 			ElementName = FileReader.Name
 			Select Case ElementName
@@ -489,7 +490,9 @@ Plx_NeuAnlSchAutoExit:
 					End While
 			End Select
 		End While
-		FileReader.Close()
+		Finally
+			FileReader.Close()
+		End Try
 	End Sub
 	
 	Private Sub P93_IndexZugInd()

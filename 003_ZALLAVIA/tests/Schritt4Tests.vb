@@ -42,11 +42,12 @@ Public Class Schritt4Tests
 
     ' Step 3's tables for the layout: a switch contact (W) and a TELLAVEL symbol contact (B) on track 1,
     ' both aimed at track M 5, a TELLAVEL symbol on track B 5 and a second one whose track B 6 is not laid.
-    Private Shared Sub Vorbereiten(Optional zuege As Boolean = True, Optional ziel As Boolean = True)
-        Ordner = Path.Combine(Path.GetTempPath(), "schritt4-" & Guid.NewGuid().ToString("N"))
+    Private Shared Sub Vorbereiten(Optional zuege As Boolean = True, Optional ziel As Boolean = True, Optional punkt As Boolean = False, Optional pult As Boolean = False)
+        Ordner = Path.Combine(Path.GetTempPath(), "schritt4" & If(punkt, ".", "-") & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(Ordner, "TempFile"))
         Dim a = Anlage()
         If Not zuege Then a.Element("Fuhrpark").Remove()
+        If pult Then a.Element("Gleisbildstellpultsammlung").Add(<Gleisbildstellpult kollektorID="7" left="0" top="0" right="10" bottom="10"/>)
         If Not ziel Then a.Descendants("KontaktZiel").Last().Remove()
         a.Save(Path.Combine(Ordner, "Anlage.anl3"))
         C1.Pfad_PlanEx = Ordner & "/"
@@ -169,6 +170,23 @@ Public Class Schritt4Tests
         Dim x = XDocument.Load(Path.Combine(Ordner, "Anlage_TELLAVEL.anl3")).Root
         Assert.Empty(x.Descendants("Zugverband"))
         Assert.Equal(2, x.Elements("Gleissystem").Last().Elements("Gleis").Count())
+    End Sub
+
+    <Fact>
+    Public Sub Schritt4_Ordner_mit_Punkt_und_vorhandenem_Stellpult()
+        ' The layout lies in a folder with a dot in its name and already has a control panel.
+        Vorbereiten(punkt:=True, pult:=True)
+        Dim aus As String = Path.Combine(Ordner, "Anlage_TELLAVEL.anl3")
+        Zeigen(Form0.FormSchritt4, "Button3", "Button1")
+        Assert.Empty(Meldungen)
+        Assert.Equal(0, CInt(C1.RC))
+        ' The existing panel stays in the collection beside the new one.
+        Dim pulte = XDocument.Load(aus).Root.Element("Gleisbildstellpultsammlung").Elements("Gleisbildstellpult")
+        Assert.Equal(2, pulte.Count())
+        Assert.Contains("7", pulte.Select(Function(p) p.@kollektorID))
+        Dim ende As Form10 = Form0.FormEnde
+        Zeigen(ende, "Button1")
+        Assert.Contains(aus, ende.Controls("Label1").Text)
     End Sub
 
     <Fact>

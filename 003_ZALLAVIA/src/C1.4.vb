@@ -38,7 +38,7 @@ ByRef LageNeu As String, ByRef KzErr As Boolean)
         End If
     
         'Aus Symmmetriegründen, Fälle OS und WN umkehren
-        If CStr(Mid(Lage, 1, 1)) = "O" Then
+        If Mid(Lage, 1, 1) = "O" Then
             ' Winkel is ByVal, so this change stays local. East-south angles from 270 to 360
             ' become -90 to 0, e.g. 300 becomes -60, so Gamma in the OS case stays continuous
             ' around 0.
@@ -578,13 +578,13 @@ ByRef LageNeu As String, ByRef KzErr As Boolean)
     
     ' This split uses the incoming Lage, not LageNeu. If Lage has no matching first or second
     ' letter, that coordinate is not assigned and keeps the caller's value.
-    Select Case CStr(Mid(Lage, 1, 1))
+    Select Case Mid(Lage, 1, 1)
         Case "O"
                 AdrNeu_X = AdrAlt_X + L2
         Case "W"
                 AdrNeu_X = AdrAlt_X - L2
     End Select
-    Select Case CStr(Mid(Lage, 2, 1))
+    Select Case Mid(Lage, 2, 1)
         Case "N"
                 AdrNeu_Y = AdrAlt_Y + B1
         Case "S"

@@ -16,7 +16,7 @@ Partial Public Class Form7
 	Private Sub P7080Z_ZielGleis(ByVal x As Byte, ByVal y As Byte, ByVal ZielGleis As Short)
 		WSGleisNr = SteuStreck_WSGleisNr(x, y + 1)
 		WSWeicheNr = SteuStreck_WSWeicheNr(x, y + 1)
-		WSBedGrust = CChar(SteuStreck_BedGrust(x, y))
+		WSBedGrust = SteuStreck_BedGrust(x, y)
 		
 		KOGleisNr = SteuStreck_WSGleisNr(x, y)
 		' Remembers which point and track select target ZielGleis.
@@ -485,7 +485,7 @@ ExitLoop:
 		KOGleisNr = SteuStreck_WSGleisNr(x, y)
 		WSGleisNr = SteuStreck_WSGleisNr(x, y + 1)
 		WSWeicheNr = SteuStreck_WSWeicheNr(x, y + 1)
-		WSBedGrust = CChar(SteuStreck_BedGrust(x, y + 1))
+		WSBedGrust = SteuStreck_BedGrust(x, y + 1)
 		
 		Kon_ZielTyp = "M"
 		Kon_Typ = "W"
@@ -518,7 +518,7 @@ ExitLoop:
 		KOGleisNr = SteuStreck_WSGleisNr(x, y)
 		WSGleisNr = SteuStreck_WSGleisNr(x, y - 1)
 		WSWeicheNr = SteuStreck_WSWeicheNr(x, y - 1)
-		WSBedGrust = CChar(SteuStreck_BedGrust(x, y - 1))
+		WSBedGrust = SteuStreck_BedGrust(x, y - 1)
 		
 		Kon_ZielTyp = "M"
 		Kon_Typ = "W"

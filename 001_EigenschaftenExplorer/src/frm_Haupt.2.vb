@@ -242,10 +242,6 @@ Partial Public Class frm_Haupt
                         Result = myutf.GetBytes(Reader.Item(1).ToString)
                         Dim txt2 = Reader.Item(1).ToString
 
-                        If txt2.StartsWith("Garant Grauwei") Then
-                            Dim X As String = ""
-                        End If
-
                         For Each element In Result
                             ' If any UTF-8 byte of the name is 103 or 189, the name comes from
                             ' Name_GER in the model's INI file.

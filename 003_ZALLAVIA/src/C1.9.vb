@@ -129,13 +129,11 @@ Partial Public Class C1
             ' Prefix match, so every process whose name starts with ProcessName is handled in
             ' turn.
             If RefreshProcess.ProcessName.StartsWith(ProcessName) Then
-                Dim tmpText As String
                 ' The handle is taken from the process itself, so only a main window that this
                 ' process owns is used.
                 RefreshProcessHandle = RefreshProcess.MainWindowHandle
                 If Not RefreshProcessHandle.Equals(IntPtr.Zero) Then
-                    tmpText = RefreshProcessHandle.ToString
-                    Diagnostics.Debug.WriteLine(tmpText)
+                    Diagnostics.Debug.WriteLine(RefreshProcessHandle.ToString)
                     Win32Api.SetForegroundWindow(RefreshProcessHandle)
                 End If
             End If

@@ -146,6 +146,16 @@ Partial Public Class C1
         Next
     End Sub
 
+    ''' <summary>
+    ''' The name step 4 gives the new EEP layout: the layout's path with "_TELLAVEL" before every dot of
+    ''' its file name, e.g. "C:\EEP.10\Anlage.anl3" -> "C:\EEP.10\Anlage_TELLAVEL.anl3". Dots in folder
+    ''' names stay.
+    ''' </summary>
+    Public Shared Function P96_TELLAVELAnlagenName() As String
+        Dim NamePos As Integer = Math.Max(InStrRev(EEPAnl_PfadUndName, "\"), InStrRev(EEPAnl_PfadUndName, "/"))
+        Return Strings.Left(EEPAnl_PfadUndName, NamePos) & Replace(Mid(EEPAnl_PfadUndName, NamePos + 1), ".", "_TELLAVEL.")
+    End Function
+
     Public Shared Sub P87_FolgeWegAlternativen(ByRef Weg_Nord As Boolean, ByRef Weg_Mitte As Boolean, ByRef Weg_Süd As Boolean, ByVal StrX As Short, ByVal StrY As Short, ByVal StrY_Alt As Short, ByVal StrStepX As Short, ByVal StrStepY As Short, ByVal KzZielRicht_WO As Char)
         ' Rückmeldung Weg_Nord/Hauptrichtung ... Süd/Nebenrichtung = True False
         Weg_Nord = False

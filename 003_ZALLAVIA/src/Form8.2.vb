@@ -425,7 +425,7 @@ Partial Public Class Form8
         Dim reader As System.Xml.XmlTextReader
         Dim z As System.Xml.XmlNodeType
         Dim File As String
-        Dim i, AnzahlStellen As Long
+        Dim i As Long
         Dim Gleis30Id As String = Nothing
 
         ' Indexed by contact target number 0..EEP_KoZiel_High. A KontaktZiel above that, or a
@@ -442,18 +442,7 @@ Partial Public Class Form8
             Zaehler8(i) = 0
         Next i
 
-        File = ""                                    ' EEP-Dateiname ermitteln
-        ' Inserts "_TELLAVEL" before every dot of the file name, e.g. "Anlage.anl" -> "Anlage_TELLAVEL.anl". Dots
-        ' in folder names are left as they are.
-        AnzahlStellen = Len(EEPAnl_PfadUndName)
-        Dim NamePos As Long = Math.Max(InStrRev(EEPAnl_PfadUndName, "\"), InStrRev(EEPAnl_PfadUndName, "/"))
-
-        For i = 1 To AnzahlStellen
-            If i > NamePos And Mid$(EEPAnl_PfadUndName, i, 1) = "." Then
-                File = File & "_TELLAVEL"
-            End If
-            File = File & Mid$(EEPAnl_PfadUndName, i, 1)
-        Next i
+        File = C1.P96_TELLAVELAnlagenName()          ' EEP-Dateiname ermitteln
 
         reader = New System.Xml.XmlTextReader(File)   ' EEP-Anlagendatei einlesen
         Try

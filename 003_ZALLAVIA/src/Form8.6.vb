@@ -304,8 +304,8 @@ Partial Public Class Form8
 
     Private Sub P60_SchaltAutosEinfuegen(ByRef DSN As String)
 
-        Dim EEPSav_DSN As String = ""
-        Dim Ind29, Ind58, max4 As Long
+        Dim EEPSav_DSN As String
+        Dim Ind58, max4 As Long
         Dim Zeile1, LeerVorhz, ZugverbandFlg As Boolean
         Dim LoesFlg, LeerFlg, KontZielFlg As Boolean
         Dim reader7 As XmlTextReader
@@ -314,12 +314,7 @@ Partial Public Class Form8
         Dim Encoding As New System.Text.UTF8Encoding()
 
         '           Gleisplan Datei Ausgabe Pfad eröffnen
-        ' As in P19, "_TELLAVEL" goes before every dot of the file name; dots in folder names stay.
-        Dim NamePos As Long = Math.Max(InStrRev(EEPAnl_PfadUndName, "\"), InStrRev(EEPAnl_PfadUndName, "/"))
-        For Ind29 = 1 To Len(EEPAnl_PfadUndName)
-            If Ind29 > NamePos And Mid(EEPAnl_PfadUndName, CInt(Ind29), 1) = "." Then EEPSav_DSN = EEPSav_DSN & "_TELLAVEL"
-            EEPSav_DSN = EEPSav_DSN & Mid(EEPAnl_PfadUndName, CInt(Ind29), 1)
-        Next
+        EEPSav_DSN = C1.P96_TELLAVELAnlagenName()
 
         reader7 = New XmlTextReader(Pfad_PlanEx & "TempFile\PlxTemp5.Xml")
         ' With no resolver set, external DTDs and entities are not fetched.

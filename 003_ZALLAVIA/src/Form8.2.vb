@@ -589,21 +589,10 @@ Partial Public Class Form8
 
         Dim U As Boolean
         Dim GleisId As Single
-        Dim j As Byte
 
-        ' Sonderzeichen in Strings ersetzen vor CInt 1 -> "," da die PC-Code-Einstellung in
-        ' der dt. Version des VB anders eingestellt werden kann als in den entsprechenden
-        ' ID-Strings in der XML-Datei          12.01.2013
-        For j = 1 To Len(Plx_GleisId)
-            U = Mid(Plx_GleisId, j, 1) = "."
-            If U = True Then
-                Mid(Plx_GleisId, j, 1) = ","
-            End If
-        Next j
-
-        ' The id is read with the invariant culture, the comma being turned back into a dot.
-        ' Example: "-2505.3" -> "-2505,3" -> 2505.3
-        ' * 10 = 25053.
+        ' The id comes with a decimal dot or, written with the PC's setting, with a comma. The comma
+        ' is made a dot and the id read with the invariant culture, whatever the PC's setting.
+        ' Example: "-2505,3" -> "-2505.3" -> 2505.3 * 10 = 25053.
         GleisId = Convert.ToSingle(Double.Parse(Plx_GleisId.Replace(",", "."), Globalization.CultureInfo.InvariantCulture) * -1) * 10
 
         ' Below 20001: minus 1000, circuit G. Below 50001: minus 20000, circuit M. Below 60001:

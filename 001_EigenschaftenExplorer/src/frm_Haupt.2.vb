@@ -270,12 +270,6 @@ Partial Public Class frm_Haupt
                     Loop
                 End With
 
-                Reader.Close()
-                Connection.Close()
-                SQLCommand.Dispose()
-                Connection.Dispose()
-                Reader = Nothing
-
                 ' Only the first matching category is loaded.
                 Exit Sub
                 Finally

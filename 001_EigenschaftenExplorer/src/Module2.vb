@@ -621,10 +621,10 @@ Module Module2
         Len = GetPrivateProfileString(TreeName, TreeEintrag, Nothing, Buffer, Buffer.Length, DateiName)
         Wert = 0
         Try
-            ' The dot is swapped for a comma before the implicit conversion to Single, which
-            ' follows the current culture. The text "1.5" becomes "1,5" and only reads as 1.5
-            ' under a comma-decimal culture.
-            Wert = Replace(Microsoft.VisualBasic.Left(Buffer, Len), ".", ",")
+            ' The dot is swapped for the current culture's decimal separator before the implicit
+            ' conversion to Single, which follows that culture. The text "1.5" reads as 1.5 under
+            ' both a comma- and a dot-decimal culture.
+            Wert = Replace(Microsoft.VisualBasic.Left(Buffer, Len), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
         Catch ex As Exception
 
         End Try

@@ -33,13 +33,18 @@ Public Class RegelTests
     <Fact>
     Public Sub Ini_liest_mit_Komma_und_schreibt_mit_Punkt()
         Dim Datei As String = Path.GetTempFileName
+        Dim Kultur = Threading.Thread.CurrentThread.CurrentCulture
         Try
             File.WriteAllText(Datei, "[Override_Vehicle]" & vbCrLf & "Weight=45.5" & vbCrLf)
             Assert.Equal("45,5", IniLesenVehicle(Datei, "Override_Vehicle", "Weight"))
             Assert.Equal("0", IniLesenVehicle(Datei, "Override_Vehicle", "Breaks"))
+            ' Under a dot-decimal culture the same entry reads as 45.5, not as 455.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+            Assert.Equal("45.5", IniLesenVehicle(Datei, "Override_Vehicle", "Weight"))
             INI_Schreiben(Datei, "Override_Vehicle", "Weight", 46)
             Assert.Equal("[Override_Vehicle]|Weight=46.00|", Replace(File.ReadAllText(Datei), vbCrLf, "|"))
         Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Kultur
             File.Delete(Datei)
         End Try
     End Sub

@@ -293,6 +293,13 @@ Module Module1
                     End If
                 End If
 
+                ' As in Alle_Inf_Dateien_einlesen, the first entry names the group, and its node
+                ' takes every level-one entry below.
+                If n = 0 Then
+                    Ebene_1 = dd(0)
+                    manikatnode1 = frm_Haupt.TreeView1.Nodes.Add(Ebene_1)
+                End If
+
                 ' USER.INF and SEARCH_MODELS.INF are compared after UCase, so any case matches.
                 ' They are read above but create no node or entry.
                 If (UCase(b(n)) = "USER.INF") Or (UCase(b(n)) = "SEARCH_MODELS.INF") Then
@@ -426,7 +433,7 @@ Module Module1
                         Katego.Add(c_4)
                         IndexA = IndexA + 1
 
-                        If dd.Length > 1 And Not dd(1) = "" Then
+                        If dd.Count > 1 And Not dd(1) = "" Then
                             w = 0
 
                             For x = 0 To dd.Count - 2
@@ -481,7 +488,7 @@ Module Module1
                         Katego.Add(c_6)
                         IndexA = IndexA + 1
 
-                        If dd.Length > 1 And Not dd(1) = "" Then
+                        If dd.Count > 1 And Not dd(1) = "" Then
                             ia = 0
 
                             For x = 0 To dd.Count - 2

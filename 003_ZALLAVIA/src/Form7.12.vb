@@ -419,7 +419,9 @@ Partial Public Class Form7
 							VerbAnf_ID = AnzGleise
 							VerbAnf_Sig = LfdSigNrTELLAVEL(AnzGleise)
 						Else
-							
+							' The row before ends without a link, so this row's first track starts without one.
+							VerbAnf_ID = 0
+							VerbAnf_Sig = 0
 						End If
 						VerbEnd_ID = LfdIdNr + 1
 						VerbEnd_Sig = LfdSigNrTELLAVEL(VerbEnd_ID)

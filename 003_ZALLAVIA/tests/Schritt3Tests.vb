@@ -113,7 +113,7 @@ Public Class Schritt3Tests
         ' Each block: "BLK;", width, height, 0, the track count, then one record of 37 four-byte
         ' fields per track: its signature and id at fields 23 and 24, then four links of signature,
         ' id and follow value. Every track has its own id, and each link names a track of the block
-        ' by the signature that track carries.
+        ' by the signature that track carries. In the panel block that track links back.
         For Each Datei As String In {"Beispiel_STA.bl11", "Beispiel_TELLAVEL.bl11"}
             r = Lesen(Datei)
             Assert.Equal("BLK;", New String(r.ReadChars(4)))
@@ -126,12 +126,16 @@ Public Class Schritt3Tests
             Next
             r.Close()
             Dim Signatur = Felder.ToDictionary(Function(f) f(24), Function(f) f(23))
+            Dim Gleis = Felder.ToDictionary(Function(f) f(24))
             Assert.Equal(Enumerable.Range(1, Anzahl), Signatur.Keys.OrderBy(Function(k) k))
             For Each f In Felder
                 ' The class id (field 10) is the first part of the track's GUID (field 2).
                 Assert.Equal(f(2), f(10))
                 For Each k In {25, 28, 31, 34}
-                    If f(k + 1) <> 0 Then Assert.Equal(Signatur(f(k + 1)), f(k))
+                    If f(k + 1) <> 0 Then
+                        Assert.Equal(Signatur(f(k + 1)), f(k))
+                        If Datei.EndsWith("_TELLAVEL.bl11") Then Assert.Contains(f(24), {26, 29, 32, 35}.Select(Function(j) Gleis(f(k + 1))(j)))
+                    End If
                 Next
             Next
             If Datei.EndsWith("_STA.bl11") Then Assert.Equal(C1.AnzSteuerGleise, Anzahl)

@@ -157,7 +157,8 @@ Public Class Form0
     Private Sub ToolStripMenuItem4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem4.Click
         Pgm_Funktion = "L"  ' Einlesen "TELLAVEL laden"
         P10_EditFunktion()
-        If RC <> 0 Then 'Fehler
+        ' As with the button, RC 9 is a cancel by the user and leaves the program running.
+        If RC <> 0 And RC <> 9 Then 'Fehler
             P99_ProgrammEnde()
         End If
     End Sub

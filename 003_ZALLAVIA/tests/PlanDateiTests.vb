@@ -127,6 +127,8 @@ Public Class PlanDateiTests
             Assert.Equal({2, 1}, {CInt(C1.Tak_Index), CInt(C1.TELLAVEL_Index)})
             Assert.Equal({"S0042", "S0042"}, {C1.Tak_Signal(0), C1.TELLAVEL_Name(1)})
             Assert.Equal({12.5F, 12.5F, 50.0F}, {C1.Tak_AdrInGleis(0), C1.TELLAVEL_PosInGleis(1), C1.TELLAVEL_Hoehe})
+            ' The editor closed with [X] (RC 9) leaves the program running, as after the button.
+            Assert.True(Haupt.Visible)
         Finally
             RemoveHandler Form0.FormEdit.Load, Zaehlen
             Haupt.Dispose()

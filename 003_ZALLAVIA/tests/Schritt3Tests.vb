@@ -125,15 +125,14 @@ Public Class Schritt3Tests
                 Felder(i) = Enumerable.Range(0, 37).Select(Function(k) r.ReadInt32()).ToArray()
             Next
             r.Close()
-            Dim Signatur = Felder.ToDictionary(Function(f) f(24), Function(f) f(23))
             Dim Gleis = Felder.ToDictionary(Function(f) f(24))
-            Assert.Equal(Enumerable.Range(1, Anzahl), Signatur.Keys.OrderBy(Function(k) k))
+            Assert.Equal(Enumerable.Range(1, Anzahl), Gleis.Keys.OrderBy(Function(k) k))
             For Each f In Felder
                 ' The class id (field 10) is the first part of the track's GUID (field 2).
                 Assert.Equal(f(2), f(10))
                 For Each k In {25, 28, 31, 34}
                     If f(k + 1) <> 0 Then
-                        Assert.Equal(Signatur(f(k + 1)), f(k))
+                        Assert.Equal(Gleis(f(k + 1))(23), f(k))
                         If Datei.EndsWith("_TELLAVEL.bl11") Then Assert.Contains(f(24), {26, 29, 32, 35}.Select(Function(j) Gleis(f(k + 1))(j)))
                     End If
                 Next
